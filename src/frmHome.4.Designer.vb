@@ -1,0 +1,4 @@
+Partial Class frmHome
+    Inherits System.Windows.Forms.Form
+
+End Class
