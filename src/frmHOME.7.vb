@@ -6,6 +6,8 @@ Imports System.IO.Ports
 Partial Friend Class frmHOME
     Inherits System.Windows.Forms.Form
 
+    Private strThisAddress As String
+
     ''' <summary>
     ''' Converts the hex string in b(1..Len(cs)) into the two checksum bytes c(1) and c(2). The
     ''' checksum is the 16-bit sum of every byte sent before it, high byte first. For example,
@@ -146,7 +148,7 @@ Partial Friend Class frmHOME
 
 
             Dim data As Byte()
-            data = New Byte() {&HBE, &HF3, &HFF, &H80, &H80, &H80, lvl3(1), lvl3(2), lvl3(3), intGL(j), c(1), c(2)}
+            data = New Byte() {&HBE, &HF3, &HFF, &H80, &H80, &H80, t(1), t(2), t(3), intGL(j), c(1), c(2)}
             SerialPort1.Write(data, 0, 12)
             Wait()
             Wait()
@@ -235,7 +237,7 @@ Err_Renamed:
         checkSum()
 
         Dim data As Byte()
-        data = New Byte() {&HBA, &HF4, &HFF, &H80, &H80, &H80, lvl3(1), lvl3(2), lvl3(3), c(1), c(2)}
+        data = New Byte() {&HBA, &HF4, &HFF, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
         SerialPort1.Write(data, 0, 11)
 
         Wait()
@@ -294,7 +296,7 @@ Err_Renamed:
 
 
         Dim data As Byte()
-        data = New Byte() {&HD9, &HF4, &HFF, &H80, &H80, &H80, lvl3(1), lvl3(2), lvl3(3), c(1), c(2)}
+        data = New Byte() {&HD9, &HF4, &HFF, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
         SerialPort1.Write(data, 0, 11)
         Wait()
         Wait()
@@ -343,7 +345,7 @@ errGetLockStatus:
         checkSum()
 
         Dim data As Byte()
-        data = New Byte() {&HB4, &HF4, &HFF, &H80, &H80, &H80, lvl3(1), lvl3(2), lvl3(3), c(1), c(2)}
+        data = New Byte() {&HB4, &HF4, &HFF, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
         SerialPort1.Write(data, 0, 11)
         Wait()
         Wait()
@@ -386,8 +388,8 @@ errGetLockStatusST30:
             txtIP(intNAD).Text = ""
         Next intNAD
         ' Positions are evenly spaced multiples of intIpp. For example, intIpp=100 and
-        ' intIPs=2 give 100, 200 and 300.
-        For intNAD = 0 To intIPs          'set them to valid quantities
+        ' h=2 give 100, 200 and 300.
+        For intNAD = 0 To h          'set them to valid quantities
             txtIP(intNAD).Text = intIpp + (intNAD * intIpp)
         Next intNAD
 
@@ -398,11 +400,11 @@ errGetLockStatusST30:
             intAH = v(1)
             intAM = v(2)
             intAL = v(3)
-            ' In group mode the frame carries the group bytes from v and 255 in all three lvl3
-            ' slots. lvl3 keeps these values after this sub, so later commands use them.
-            lvl3(1) = 255
-            lvl3(2) = 255
-            lvl3(3) = 255
+            ' In group mode the frame carries the group bytes from v and 255 in all three t
+            ' slots. t keeps these values after this sub, so later commands use them.
+            t(1) = 255
+            t(2) = 255
+            t(3) = 255
             ' 2001 and 1620 are the byte sums of the fixed fields for the first entry in each
             ' mode. csIn + ipHb + ipLb + total gives the full sum.
             csIn = 2001
@@ -413,7 +415,7 @@ errGetLockStatusST30:
         End If
 
 
-        For intNAD = 0 To intIPs
+        For intNAD = 0 To h
             If txtIP(intNAD).Text = "" Then GoTo NextNAD
             If txtIP(intNAD).Text = "None" Then GoTo NextNAD
 
@@ -480,7 +482,7 @@ errGetLockStatusST30:
 
             Dim data As Byte()
             ' The low position byte goes before the high one.
-            data = New Byte() {&HEA, &HF0, &HFF, intAH, intAM, intAL, lvl3(1), lvl3(2), lvl3(3), &HFD, ipNV(intNAD) - 1, ipLb, ipHb, c(1), c(2)}
+            data = New Byte() {&HEA, &HF0, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), &HFD, ipNV(intNAD) - 1, ipLb, ipHb, c(1), c(2)}
             SerialPort1.Write(data, 0, 15)
 
 
