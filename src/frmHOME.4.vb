@@ -215,7 +215,7 @@ Partial Friend Class frmHOME
 		tmrLIMIT.Enabled = True
 	End Sub
 	
-	Private Sub cmdSetLabel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetLabel.Click, _cmdSetLabel_0.Click, _cmdSetLabel_1.Click
+	Private Sub cmdSetLabel_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetLabel.Click
 		Dim Index As Short = cmdSetLabel.GetIndex(eventSender)
   
 		' From here on errors are ignored, so a failed or repeated Open does not stop setID from

@@ -11,7 +11,7 @@ Partial Friend Class frmHOME
 	''' Handles the manual movement buttons. It checks the address box, enables or disables the
 	''' controls to match, and then sends the frame for the pressed Index.
 	''' </summary>
-	Private Sub cmdMovement_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _cmdMovement_0.Click, _cmdMovement_1.Click, _cmdMovement_7.Click, cmdMovement.Click
+	Private Sub cmdMovement_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdMovement.Click
 		Dim Index As Short = cmdMovement.GetIndex(eventSender)
 		Dim X1 As Object
 		'Code for manual Movement.
@@ -503,7 +503,7 @@ Partial Friend Class frmHOME
 				intABL = 65535 - Val(txtValue(5).Text)
 				' For example, a pulse of 100 gives 65435, Hex$ FF9B, so intMAB is 255 and intLAB
 				' is 155.
-				strAB = Hex$(intABL)
+				strAB = VB.Right("000" & Hex$(intABL), 4)
 
 				'step 2 - convert hex string into seperate value
 				Dim X17 As String
