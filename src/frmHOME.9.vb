@@ -356,7 +356,7 @@ TIPPERR_Renamed:
     ' The step is sent inverted. Example: a step of 10 gives 245, which is "F5" in hex and is
     ' rebuilt into ipLb = 15 * 16 + 5 = 245.
     NLF = 255 - NLS
-    cs = Hex(NLF)
+    cs = Hex(NLF).PadLeft(2, "0"c)
     'usage: Hex(Expression)
 
     For intCount = 1 To 2
@@ -403,7 +403,7 @@ TIPPERR_Renamed:
     ' changing this base too.
     cs = Hex(1644 + ipLb + total)
     If optGroup.Checked Then
-      cs = Hex(2025 + ipHb + ipLb + Totalg)
+      cs = Hex(2025 + ipLb + Totalg)
     Else
     End If
 
@@ -455,7 +455,7 @@ TIPPERR_Renamed:
 
     NLS = Val(Me.txtNLS.Text)
     NLF = 255 - NLS
-    cs = Hex(NLF)
+    cs = Hex(NLF).PadLeft(2, "0"c)
     'usage: Hex(Expression)
 
     For intCount = 1 To 2
@@ -502,7 +502,7 @@ TIPPERR_Renamed:
     ' instead of 255. The group base 2024 is likewise one less than 2025.
     cs = Hex(1643 + ipLb + total)
     If optGroup.Checked Then
-      cs = Hex(2024 + ipHb + ipLb + Totalg)
+      cs = Hex(2024 + ipLb + Totalg)
     Else
     End If
 
