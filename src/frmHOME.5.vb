@@ -551,7 +551,7 @@ cmdRead_Click_Error:
 		
 		' 1878 is the sum of EA F0 FF, 3 × 128 and three FF bytes, plus ipHb.
 		cs = Hex$(1878 + ipHb + total)
-		If optGroup.Checked Then cs = Hex$((2259 + ipHb + ipLb + Totalg))
+		If optGroup.Checked Then cs = Hex$((2259 + ipHb + Totalg))
 		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount

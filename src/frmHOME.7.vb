@@ -381,8 +381,8 @@ errGetLockStatusST30:
         Dim intNAD As Object
 
         On Error GoTo SeriErr
-        ' intFlag=1 suppresses sending entirely.
-        If intFlag = 1 Then Exit Sub
+        ' intFlag=1 keeps the positions the user typed.
+        If intFlag <> 1 Then
         'get arrow settings first
         For intNAD = 0 To 15 'set all to blank
             txtIP(intNAD).Text = ""
@@ -392,6 +392,7 @@ errGetLockStatusST30:
         For intNAD = 0 To h          'set them to valid quantities
             txtIP(intNAD).Text = intIpp + (intNAD * intIpp)
         Next intNAD
+        End If
 
         csIn = 1620      'Command size for setting IP's
 

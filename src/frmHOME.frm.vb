@@ -90,7 +90,7 @@ Partial Friend Class frmHOME
 		cs = Hex(1367 + intCSH + ipHb + ipLb + total)
 		If optGroup.Checked = True Then
 			' 1748 = 983 + 3 × 255 for the t bytes. The v address enters through Totalg.
-			cs = Hex(1748 + ipHb + ipLb + Totalg)
+			cs = Hex(1748 + intCSH + ipHb + ipLb + Totalg)
 		End If
 		
 		' The hex text of the sum is split into b, one digit per entry, before checkSum is called.
