@@ -338,13 +338,13 @@ PortError:
 			' The constant equals the sum of the fixed bytes: 229+242+255+3×255+253+255 = 1999 for
 			' group, and 229+242+255+3×128+253+255 = 1618 for single. If a fixed byte changes, its
 			' constant must change by the same amount.
-			cs = CStr(1999 + Totalg)
+			cs = Hex(1999 + Totalg)
 		Else
 			intAH = 128
 			intAM = 128
 			intAL = 128
 			
-			cs = CStr(1618 + total)
+			cs = Hex(1618 + total)
 		End If
 		For intCount = 1 To Len(cs)
 			' Each character of cs goes into b(1) onward. c(1) and c(2) are then sent as the last
@@ -374,7 +374,7 @@ PortError:
 	Private Sub getT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles getT.Click
 		On Error Resume Next
 		SerialPort1.Open()
-		' Unlike the set commands, cs is built with Hex here. 1096 = 213+244+255+3×128. This
+		' As in the set commands, cs is built with Hex. 1096 = 213+244+255+3×128. This
 		' command is always single-addressed, and the port closes right after the write, so no
 		' reply is read here.
 		cs = Hex(1096 + total)
@@ -416,13 +416,13 @@ PortError:
 			t(1) = 255
 			t(2) = 255
 			t(3) = 255
-			cs = CStr(1998 + Totalg)
+			cs = Hex(1998 + Totalg)
 		Else
 			intAH = 128
 			intAM = 128
 			intAL = 128
 			
-			cs = CStr(1617 + total)
+			cs = Hex(1617 + total)
 		End If
 		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
@@ -467,12 +467,12 @@ PortError:
 			t(1) = 255
 			t(2) = 255
 			t(3) = 255
-			cs = CStr(2000 + Totalg)
+			cs = Hex(2000 + Totalg)
 		Else
 			intAH = 128
 			intAM = 128
 			intAL = 128
-			cs = CStr(1619 + total)
+			cs = Hex(1619 + total)
 		End If
 		
 		For intCount = 1 To Len(cs)

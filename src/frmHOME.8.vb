@@ -75,6 +75,7 @@ JUMPOUT:
 	End Sub
 	
 	Private Sub tmrAuto_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrAuto.Tick
+		On Error GoTo tmrAutoTimeout
 		Dim intCount2, intColumn As Short
 		
 		intColumn = 1
@@ -125,6 +126,14 @@ JUMPOUT:
 5: 
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		tmrAuto.Enabled = False
+		Exit Sub
+tmrAutoTimeout:
+		Beep()
+		txtAUTO.Text = vbNullString
+		tmrAuto.Enabled = False
+		Me.Cursor = System.Windows.Forms.Cursors.Default
+		txtAUTO.Text = "DATA ERROR, MOTORS CONNECTED?"
+		On Error GoTo 0
 	End Sub
 	
 	Private Sub tmrIR_Timer()
@@ -293,7 +302,6 @@ JUMPOUT:
 	
 	Public Sub setGAs()
 		Dim igh, igm, igl, csga As Short
-		Dim cs As String
 		Dim intCount2 As Short
 		Dim Tbuff() As Byte
 		
