@@ -2268,7 +2268,7 @@ Partial Class frmHOME
         Me.cmdSR.Name = "cmdSR"
         Me.cmdSR.Size = New System.Drawing.Size(130, 26)
         Me.cmdSR.TabIndex = 10
-        Me.cmdSR.Text = "SR Command"
+        Me.cmdSR.Text = "Standard Rotation"
         Me.cmdSR.UseVisualStyleBackColor = True
         '
         'cmdRR
@@ -2278,7 +2278,7 @@ Partial Class frmHOME
         Me.cmdRR.Name = "cmdRR"
         Me.cmdRR.Size = New System.Drawing.Size(130, 26)
         Me.cmdRR.TabIndex = 11
-        Me.cmdRR.Text = "RR Command"
+        Me.cmdRR.Text = "Reverse Rotation"
         Me.cmdRR.UseVisualStyleBackColor = True
         '
         'cmdW
@@ -2288,7 +2288,7 @@ Partial Class frmHOME
         Me.cmdW.Name = "cmdW"
         Me.cmdW.Size = New System.Drawing.Size(130, 26)
         Me.cmdW.TabIndex = 12
-        Me.cmdW.Text = "W Command"
+        Me.cmdW.Text = "Wink"
         Me.cmdW.UseVisualStyleBackColor = True
         '
         'cmdSUP
