@@ -394,7 +394,7 @@ Public Class Motor
             End If
           Case Else : Return "C33 with no option (" & a.ToString("X2") & "), ignored"
         End Select
-        Return LockBy(True, prio, moved & ";")
+        Return LockBy(True, prio, moved & ", then")
       Case f(0) = &HFD AndAlso n = 12
         Return MoveTo(If(Dir(True) > 0, Limit, 0), "C34 down")
       Case f(0) = &HFC AndAlso n = 15
