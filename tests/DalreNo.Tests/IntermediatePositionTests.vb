@@ -2,8 +2,6 @@
 ' delete one, erase all and clear, in Single mode and for a group (stand-in motor: wire A9CBED =
 ' printed 123456, limit 1000).
 Public Class IntermediatePositionTests
-    Private Const Motor As String = "A9CBED:1000:KITCHEN"
-
     ''' <summary>The 16 IP boxes as one line, for short assertions.</summary>
     Private Shared Function IPs(f As DalreNo.frmHOME) As String
         Return String.Join(",", Enumerable.Range(0, 16).Select(Function(i) f.txtIP(i).Text))
@@ -13,17 +11,9 @@ Public Class IntermediatePositionTests
         Return String.Join(",", Enumerable.Range(0, 16).Select(Function(i) If(i < slots.Length AndAlso slots(i) <> "", slots(i), "None")))
     End Function
 
-    ''' <summary>A rig with the motor connected and chosen in Single mode.</summary>
-    Private Shared Function OnTheMotor() As Rig
-        Dim rig As New Rig(Motor)
-        rig.Show()
-        rig.SelectSingle("123456")
-        Return rig
-    End Function
-
     <Fact>
     Public Sub SetIPsStoresTheTypedPositionsAndReadAllShowsThem()
-        Using rig As Rig = OnTheMotor()
+        Using rig As Rig = SingleRig()
             Dim f = rig.Form
             f.txtIP(0).Text = "100"
             f.txtIP(1).Text = "1200"
@@ -44,7 +34,7 @@ Public Class IntermediatePositionTests
 
     <Fact>
     Public Sub SetHereStoresTheMotorsCurrentPosition()
-        Using rig As Rig = OnTheMotor()
+        Using rig As Rig = SingleRig()
             Dim f = rig.Form
             f.txtValue(6).Text = "40"
             f.cmdMovement(8).PerformClick()
@@ -57,7 +47,7 @@ Public Class IntermediatePositionTests
 
     <Fact>
     Public Sub SpaceEvenlyThenSetByPercentEachEndWithTheReRead()
-        Using rig As Rig = OnTheMotor()
+        Using rig As Rig = SingleRig()
             Dim f = rig.Form
             f.txtEIP.Text = "3"
             f.cmdNIP.PerformClick()
@@ -71,7 +61,7 @@ Public Class IntermediatePositionTests
 
     <Fact>
     Public Sub DeleteOneAndEraseAllAskFirstAndCancelSendsNothing()
-        Using rig As Rig = OnTheMotor()
+        Using rig As Rig = SingleRig()
             Dim f = rig.Form
             f.txtEIP.Text = "4"
             f.cmdNIP.PerformClick()
@@ -87,18 +77,16 @@ Public Class IntermediatePositionTests
             rig.Answer("OK")
             f.cmdKILL.PerformClick()
             Assert.Equal(NoneBut(), IPs(f))
-            Assert.Equal(1, Text.RegularExpressions.Regex.Matches(rig.BusText, "C31 IP 2 deleted").Count)
-            Assert.Equal(1, Text.RegularExpressions.Regex.Matches(rig.BusText, "C15 all IPs erased").Count)
+            Assert.Equal(1, Count(rig.BusText, "C31 IP 2 deleted"))
+            Assert.Equal(1, Count(rig.BusText, "C15 all IPs erased"))
         End Using
     End Sub
 
     <Fact>
     Public Sub GroupFramesReachTheGroupsMotorAndASingleReadShowsThem()
-        Using rig As Rig = OnTheMotor()
+        Using rig As Rig = SingleRig()
             Dim f = rig.Form
-            f.cmdGAC.PerformClick()
-            f.txtGroupAddr(0).Text = "012345"
-            f.cmdGroupSet.PerformClick()
+            JoinGroup(f, "012345")
             rig.SelectGroup("012345")
             f.txtEIP.Text = "4"
             f.cmdNIP.PerformClick()
