@@ -8,8 +8,7 @@ Partial Friend Class frmHOME
 
     ''' <summary>
     ''' Runs on both check and uncheck. The statements before the If run either way, so unchecking
-    ''' also leaves optSingle, frmILT and both check boxes disabled, and it overwrites txtAddress
-    ''' with txtBOTH.
+    ''' also leaves optSingle, frmILT and both check boxes disabled.
     ''' </summary>
     Private Sub optGroup_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optGroup.CheckedChanged
 
@@ -22,8 +21,8 @@ Partial Friend Class frmHOME
         ' txtBOTH holds the complemented, reversed form that tmrAddress_Tick writes, so group
         ' addressing starts from that form. Unlike single mode, a 5-digit entry gets no leading
         ' zero here.
-        txtAddress.Text = txtBOTH.Text
         If eventSender.Checked Then
+            txtAddress.Text = txtBOTH.Text
             txtST30Addr.Text = ""
             tmrReadPos.Enabled = False ' Disable Single Pos read
             strTempAddr = UCase(txtAddress.Text)   '  Set to the the current VB Address
