@@ -71,6 +71,9 @@ Friend Class Rig
             If box Is Form OrElse Not box.Modal OrElse answers.Count = 0 Then Continue For
             Dim reply As String = answers.Dequeue()
             Dim parts() As String = reply.Split("|"c)
+            ' Mono's message box paints its text (no Label): take it from the box's own field.
+            Dim text As Reflection.FieldInfo = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If text IsNot Nothing Then Prompts.Add(CStr(text.GetValue(box)))
             For Each c As Control In box.Controls
                 If TypeOf c Is Label Then Prompts.Add(c.Text)
                 If TypeOf c Is TextBox AndAlso parts.Length > 1 Then c.Text = parts(0)
