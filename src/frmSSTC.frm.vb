@@ -105,7 +105,7 @@ Partial Friend Class frmHOME
 				txtP.Enabled = False
 
 			Case Else
-				txtAddress.BackColor = ColorTranslator.FromOle(&H80000005)
+				txtAddress.BackColor = ColorTranslator.FromOle(WHITE)
 				txtAddress.Text = UCase(txtAddress.Text)
 
 				'enable the buttons

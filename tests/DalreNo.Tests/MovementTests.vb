@@ -26,9 +26,8 @@ Public Class MovementTests
         rig.Form.cmdGroupSet.PerformClick()
     End Sub
 
-    ''' <summary>Leaves Group for Single as a user can: clicking Single straight from Group unchecks
-    ''' both (optGroup_CheckedChanged copies the printed txtBOTH into txtAddress on uncheck), so
-    ''' the address is typed again first.</summary>
+    ''' <summary>Leaves Group for Single as a user does: Group disables Single, so the address is
+    ''' typed again (which clears Group) before Single is clicked.</summary>
     Friend Shared Sub SingleAgain(rig As Rig, printed As String)
         rig.Form.txtBOTH.Text = ""
         rig.SelectSingle(printed)
@@ -53,6 +52,7 @@ Public Class MovementTests
             Assert.Equal("Done", f.lblEPu.Text)
             Assert.Contains("C36 stop: position stays 0", rig.BusText)
             Assert.True(Enumerable.Range(0, 13).All(Function(i) f.cmdMovement(i).Enabled))
+            Assert.Equal(Drawing.Color.White.ToArgb(), f.txtAddress.BackColor.ToArgb()) ' the address stays readable
             f.cmdMovement(12).PerformClick()
             Assert.Equal({"10", "10", "10", "10", "", "", ""}, Enumerable.Range(1, 7).Select(Function(i) f.txtValue(i).Text))
         End Using
