@@ -78,9 +78,6 @@ Friend Class Rig
                 If TypeOf c Is Label Then Prompts.Add(c.Text)
                 If TypeOf c Is TextBox AndAlso parts.Length > 1 Then c.Text = parts(0)
             Next
-            ' Mono's MsgBox paints its prompt instead of showing it in a Label.
-            Dim painted = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            If painted IsNot Nothing Then Prompts.Add(CStr(painted.GetValue(box)))
             For Each c As Control In box.Controls
                 If TypeOf c Is Button AndAlso c.Text.Replace("&", "") = parts(parts.Length - 1) Then CType(c, Button).PerformClick()
             Next
