@@ -2,7 +2,6 @@
 ' rotation, wink, factory reset) and the pulse-count boxes (stand-in motor: wire A9CBED =
 ' printed 123456, limit 1000, standing at the up limit 0; group 012345 once joined).
 Public Class LimitAndResetTests
-    Private Const Kitchen As String = "A9CBED:1000:KITCHEN"
     Private Const Caution As String = "*** CAUTION ***, YOU ARE ABOUT TO ENABLE LIMIT ADJUST MODE, CONTINUE?"
     Private Const NotAtLimit As String = "Note, Motor Must be at a Limit to Adjust."
     Private Const IsReset As String = "***** MOTOR IS RESET *****"
@@ -22,30 +21,16 @@ Public Class LimitAndResetTests
                     button.Name & ": shows " & f.txtPulseCount(1).Text & "/" & f.txtPulseCount(0).Text & ", wanted " & limit & "/" & position & vbLf & rig.BusText)
     End Sub
 
-    ''' <summary>Starts the bus with the kitchen motor, shows the form and selects the motor in Single.</summary>
-    Private Shared Function KitchenInSingle() As Rig
-        Dim rig As New Rig(Kitchen)
-        Try
-            rig.Show()
-            rig.SelectSingle("123456")
-        Catch
-            rig.Dispose()
-            Throw
-        End Try
-        Return rig
-    End Function
-
-    ''' <summary>Stores group 012345 in the motor's slot 0 (Set Groups stops at the empty slot 1), then selects Group.</summary>
+    ''' <summary>Stores group 012345 in the motor's slot 0, then selects Group.</summary>
     Private Shared Sub SelectTheGroup(rig As Rig)
-        rig.Form.txtGroupAddr(0).Text = "012345"
-        rig.Form.cmdGroupSet.PerformClick()
+        JoinGroup(rig.Form, "012345")
         Assert.True(Rig.Until(Function() rig.BusText.Contains("C2 group slot 0 = 012345"), 5000), rig.BusText)
         rig.SelectGroup("012345")
     End Sub
 
     <Fact>
     Public Sub LimitAdjustAtALimitEnablesJogsAndMoves()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkLIMITS)
             Assert.Equal(Caution, rig.Prompts.Single())
@@ -57,7 +42,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub LimitAdjustCancelledOrAwayFromALimitStaysIdleAndAtTheBottomProceeds()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkLIMITS, "Cancel")
             Assert.True(f.rbIDLE.Checked)
@@ -82,7 +67,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub JogsAndTimedMovesMoveTheMotorAndReadItBack()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkLIMITS)
             f.txtPD.Text = "300"
@@ -98,7 +83,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub StepAndCountBoxesAnswerValuesOutOfRange()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             ' Each box, a value typed, the message its handler shows ("x" in txtNLS also puts back 10).
             Dim cases = {(f.txtPU, "0", "Enter a number greater than 0"), (f.txtPU, "x", "Must enter a number"),
@@ -116,7 +101,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub ResetModeEnablesTheResetButtons()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkRESET)
             Assert.Equal("*** CAUTION ***, YOU ARE ABOUT TO ENABLE RESET MOTOR MODE, CONTINUE?", rig.Prompts.Single())
@@ -129,7 +114,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub SetLimitsHereAndByCountChangeTheStoredLimit()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkLIMITS)
             f.txtPD.Text = "300"
@@ -144,7 +129,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub NudgesMoveTheDownLimitByTheStep()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkRESET)
             f.txtNLS.Text = "20"
@@ -157,7 +142,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub GroupJogsLimitsAndNudgesReachTheGroupsMotors()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             SelectTheGroup(rig)
             Enter(rig, f.chkLIMITS)
@@ -196,7 +181,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub ReverseRotationTurnsUpIntoDownStandardTurnsItBackAndWinkIsSent()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkRESET)
             rig.Click(f.cmdRR, 1500)
@@ -214,7 +199,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub GroupReverseRotationAndWinkReachTheGroupsMotors()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             SelectTheGroup(rig)
             Enter(rig, f.chkRESET)
@@ -229,7 +214,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub FactoryResetClearsTheLimitsAndResetModeThenSaysSo()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkRESET)
             rig.Answer("OK")
@@ -246,7 +231,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub CancelledResetModeAndCancelledResetSendNothing()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             Enter(rig, f.chkRESET, "Cancel")
             Assert.True(f.rbIDLE.Checked)
@@ -262,7 +247,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub GroupFactoryResetReachesTheGroupsMotors()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             SelectTheGroup(rig)
             Enter(rig, f.chkRESET)
@@ -275,7 +260,7 @@ Public Class LimitAndResetTests
 
     <Fact>
     Public Sub ClearEmptiesThePulseCountsAndGetPositionReadsThemAgain()
-        Using rig = KitchenInSingle()
+        Using rig = SingleRig()
             Dim f = rig.Form
             rig.Click(f.cmdCPu)
             Assert.Equal("", f.txtPulseCount(0).Text & f.txtPulseCount(1).Text)

@@ -20,10 +20,7 @@ Public Class MovementTests
     ''' <summary>Puts the group address in slot 0 of a motor's group table with Set (group addresses).</summary>
     Friend Shared Sub Join(rig As Rig, printed As String, group As String)
         rig.SelectSingle(printed)
-        For i As Short = 0 To 15
-            rig.Form.txtGroupAddr(i).Text = If(i = 0, group, "FFFFFF")
-        Next
-        rig.Form.cmdGroupSet.PerformClick()
+        JoinGroup(rig.Form, group)
     End Sub
 
     ''' <summary>Leaves Group for Single as a user does: Group disables Single, so the address is

@@ -5,8 +5,13 @@ Friend Module OnTheMotor
 
     Friend Function SingleRig() As Rig
         Dim rig As New Rig(Motor)
-        rig.Show()
-        rig.SelectSingle("123456")
+        Try
+            rig.Show()
+            rig.SelectSingle("123456")
+        Catch
+            rig.Dispose()
+            Throw
+        End Try
         Return rig
     End Function
 
