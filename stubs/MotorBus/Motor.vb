@@ -140,11 +140,17 @@ Public Class Motor
     Return r
   End Function
 
-  Shared Sub Seal(ByVal r As Byte())
+  ' The checksum: the 16-bit sum of every byte before the last two.
+  Public Shared Function ByteSum(ByVal r As Byte()) As Integer
     Dim sum As Integer = 0
     For i As Integer = 0 To r.Length - 3
       sum += r(i)
     Next
+    Return sum And &HFFFF
+  End Function
+
+  Shared Sub Seal(ByVal r As Byte())
+    Dim sum As Integer = ByteSum(r)
     r(r.Length - 2) = CByte((sum >> 8) And 255)
     r(r.Length - 1) = CByte(sum And 255)
   End Sub

@@ -169,20 +169,12 @@ Module MotorBus
     If p.Count < k + 2 Then Return False
     Dim size As Integer = 255 - p(k + 1)
     If size < 11 OrElse size > 40 OrElse p.Count < k + size Then Return False
-    Dim sum As Integer = 0
-    For i As Integer = k To k + size - 3
-      sum += p(i)
-    Next
-    Return (sum And &HFFFF) = p(k + size - 2) * 256 + p(k + size - 1)
+    Return Motor.ByteSum(p.GetRange(k, size).ToArray()) = p(k + size - 2) * 256 + p(k + size - 1)
   End Function
 
   Sub Handle(ByVal f As Byte())
     Dim n As Integer = f.Length
-    Dim sum As Integer = 0
-    For i As Integer = 0 To n - 3
-      sum += f(i)
-    Next
-    sum = sum And &HFFFF
+    Dim sum As Integer = Motor.ByteSum(f)
     Dim got As Integer = f(n - 2) * 256 + f(n - 1)
     If sum <> got Then
       Log("<- " & HexOf(f) & "  ignored: checksum " & got.ToString("X4") & ", byte sum is " & sum.ToString("X4"))
