@@ -2,7 +2,7 @@
 ' It opens the far end of a pty pair (socat) whose near end the program opens as its serial
 ' port, and answers the frames of shared/protocol.md as a bus of motors would.
 '
-'   mono MotorBus.exe PTY WIRE[:LIMIT[:LABEL]] ...
+'   mono MotorBus.exe PTY [WIRE[:LIMIT[:LABEL]] ...]   (no motor: a bus where nothing answers)
 '   e.g. mono MotorBus.exe /tmp/motorbus A9CBED:1000:KITCHEN 5634EC:2000
 ' WIRE is the motor's wire address as 6 hex digits (frame bytes 6-8); the program prints it as
 ' the per-byte complement reversed (wire A9 CB ED is printed 123456). LIMIT is the travel in
@@ -68,7 +68,7 @@ Module MotorBus
   Dim Bus As FileStream
 
   Function Main(ByVal args As String()) As Integer
-    If args.Length < 2 Then
+    If args.Length < 1 Then
       Console.Error.WriteLine("usage: mono MotorBus.exe PTY WIRE[:LIMIT[:LABEL]] ...   e.g. /tmp/motorbus A9CBED:1000:KITCHEN 5634EC:2000")
       Return 2
     End If

@@ -29,7 +29,7 @@ Friend Class Rig
         socat = Launch("socat", "pty,raw,echo=0,link=" & Port & " pty,raw,echo=0,link=" & far, Nothing)
         Assert.True(Until(Function() File.Exists(Port) AndAlso File.Exists(far), 5000), "socat made no pty pair")
         bus = Launch("mono", Quote(Path.Combine(Root, "stubs/MotorBus/bin/Debug/net48/MotorBus.exe")) & " " & far & " " & String.Join(" ", motors), busLog)
-        Pump(1000)
+        Assert.True(Until(Function() BusText.Contains("listening on"), 10000), "the stand-in did not open its pty" & vbLf & BusText)
     End Sub
 
     ''' <summary>Creates and shows frmHOME; with connect, picks the rig's port and presses Connect.</summary>
