@@ -197,7 +197,8 @@ PortError:
 	End Sub
 	Private Sub txtBOTH_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtBOTH.TextChanged
 		
-		If Len(txtBOTH.Text) = 0 Then
+		' Cleared while disconnecting, the box leaves Get Address disabled.
+		If Len(txtBOTH.Text) = 0 And blnConnected Then
 			cmdGetAddress.Enabled = True
 		End If
 		' The address is converted only at exactly six characters. Any other length unchecks and
@@ -375,8 +376,8 @@ PortError:
 		On Error Resume Next
 		SerialPort1.Open()
 		' As in the set commands, cs is built with Hex. 1096 = 213+244+255+3×128. This
-		' command is always single-addressed, and the port closes right after the write, so no
-		' reply is read here.
+		' command is always single-addressed, and no reply is read here. The port is closed
+		' after the write only when the form is not connected, so later commands still reach it.
 		cs = Hex(1096 + total)
 		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
@@ -398,7 +399,7 @@ PortError:
 		byteData(10) = c(2)
 		
 		SerialPort1.Write(byteData, 0, 11)
-		SerialPort1.Close()
+		If Not blnConnected Then SerialPort1.Close()
 	End Sub
 	''' <summary>
 	''' This differs from setTL only in byte 10 (254 instead of 255), so both constants are one
@@ -656,8 +657,10 @@ PortError:
 				' The reply is read as 16 bytes with a 200 ms timeout, and only byte 11 is
 				' checked. &H9B or &HFF lets the adjust mode proceed. Any other value disables all
 				' limit and reset controls.
-				Call SerialPort1.Read(rcvBuf, 0, 16)
+				Call ReadReply(16)
 				pulsel = rcvBuf(11)
+				' A reply that did not come gives no status, so the mode is not enabled.
+				If Err.Number <> 0 Then pulsel = 0
 				If pulsel = &H9BS Then
 					'MOTOR IS OK FOR ADJUST/ENABLE LIMITS
 				ElseIf pulsel = &HFFS Then
@@ -782,9 +785,10 @@ PortError:
 			Wait()
 			
 			SerialPort1.ReadTimeout = 200
-			Call SerialPort1.Read(rcvBuf, 0, 16)
-			' Bytes 9 to 13 all being zero is taken as reset mode.
-			If rcvBuf(9) = 0 Then
+			Call ReadReply(16)
+			' Bytes 9 to 13 all being zero is taken as reset mode; a reply that did not come
+			' says nothing.
+			If rcvBuf(9) = 0 And Err.Number = 0 Then
 				If rcvBuf(10) = 0 Then
 					If rcvBuf(11) = 0 Then
 						If rcvBuf(12) = 0 Then

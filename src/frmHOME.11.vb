@@ -151,6 +151,7 @@ EXIS90: Beep()
             txtGroupAddr(m).Text = "***"
         Next m
         lblError.Text = ""
+        SerialPort1.DiscardInBuffer()
         ' Each request's constant is 875 plus its first command byte (954 = 875 + &H4F, 953 = 875
         ' + &H4E, down to 948 = 875 + &H49). Keep the two in step if a command byte changes.
         cs = Hex$(954 + total)
@@ -169,7 +170,7 @@ EXIS90: Beep()
         ' ReadTimeout is in milliseconds. A timeout raises an error that goes to EXIS99 and skips
         ' every later request.
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         ' Bytes 9 to 12 hold a 32-bit value, low byte first, and it is shown as its complement.
         ' For example, bytes FE FF FF FF give 4294967295 - 4294967294 = 1.
         limitl = rcvBuf(9)
@@ -195,7 +196,7 @@ EXIS90: Beep()
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = (limith * 256)
@@ -218,7 +219,7 @@ EXIS90: Beep()
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = (limith * 256)
@@ -243,7 +244,7 @@ EXIS90: Beep()
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = (limith * 256)
@@ -267,7 +268,7 @@ EXIS90: Beep()
         Wait()
         SerialPort1.ReadTimeout = 200
         ' These replies are read as 13 bytes, and only bytes 9 and 10 are used.
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = (limith * 256)
@@ -286,7 +287,7 @@ EXIS90: Beep()
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = (limith * 256)
@@ -305,7 +306,7 @@ EXIS90: Beep()
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = (limith * 256)

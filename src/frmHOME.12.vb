@@ -19,6 +19,7 @@ Partial Friend Class frmHOME
             txtGroupAddr.Item(I).Text = "***"
         Next I
         lblError.Text = ""
+        SerialPort1.DiscardInBuffer()
         ' &H3BB is the sum of the six fixed bytes below (4F+F4+F8+80+80+80); a different command
         ' byte moves it by the same amount, as &H3B8 does for 4C.
         cs = Hex$(&H3BB + total)
@@ -36,7 +37,7 @@ Partial Friend Class frmHOME
         Wait()
         ' A reply missing for 200 ms raises a timeout and leaves through cmd_err.
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -61,7 +62,7 @@ Partial Friend Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -87,7 +88,7 @@ Partial Friend Class frmHOME
         SerialPort1.ReadTimeout = 200
         ' This reply is shorter and only bytes 9 and 10 are used; later bytes in rcvBuf remain
         ' from the previous reply.
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -107,7 +108,7 @@ Partial Friend Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -127,7 +128,7 @@ Partial Friend Class frmHOME
         Wait()
 
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -146,7 +147,7 @@ Partial Friend Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -167,7 +168,7 @@ Partial Friend Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256

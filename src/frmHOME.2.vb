@@ -110,6 +110,7 @@ Partial Friend Class frmHOME
 ErrHandler: 
 		On Error GoTo 0
 		Beep()
+		Me.Cursor = System.Windows.Forms.Cursors.Default
 		Exit Sub
 	End Sub
 	

@@ -8,6 +8,7 @@ Partial Class frmHOME
     Private Sub cmdLSU_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim Y As Object
         Dim lp As Object
+        On Error GoTo cmd_err
         l1.Visible = True
         l2.Visible = True
         l3.Visible = True
@@ -26,6 +27,7 @@ Partial Class frmHOME
             txtGroupAddr(Y).Width = VB6.TwipsToPixelsX(1200)
         Next Y
         lblError.Text = ""
+        SerialPort1.DiscardInBuffer()
         ' The added constant is the sum of every fixed byte in the packet below: 0x4F + 0xF4 +
         ' 0xF8 + 3 * 0x80 = 955, and total adds the rest. Each hex digit of the sum goes into
         ' b(1), b(2) and onward for checkSum. Changing a command byte means changing this constant
@@ -41,10 +43,10 @@ Partial Class frmHOME
         Wait()
         Wait()
         Wait()
-        ' Read throws TimeoutException if nothing arrives within 200 ms. The four Wait calls
-        ' before it give the motor time to answer.
+        ' ReadReply throws TimeoutException if the reply is not in within 200 ms; that leaves
+        ' through cmd_err. The four Wait calls before it give the motor time to answer.
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -67,7 +69,7 @@ Partial Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -90,7 +92,7 @@ Partial Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -107,7 +109,7 @@ Partial Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -124,7 +126,7 @@ Partial Class frmHOME
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -133,6 +135,10 @@ Partial Class frmHOME
         txtGroupAddr(8).Text = "n/a"
         txtGroupAddr(9).Text = "n/a"
         txtGroupAddr(10).Text = "n/a"
+        Exit Sub
+cmd_err:
+        Beep()
+        Beep()
 	End Sub
     Private Sub cmdDMS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDMS.Click
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -155,11 +161,10 @@ Partial Class frmHOME
         Dim p As Short
         spsf = Val(txtPD.Text)
         ' The duration is sent inverted. For example, txtPD = 100 gives 65435 = FF9B, so ipHb =
-        ' 255 and ipLb = 155, sent low byte first. The digit loop expects Hex to give exactly four
-        ' digits, which holds for inputs 0 to 61439; a shorter string leaves later intIPa entries
-        ' holding earlier values.
+        ' 255 and ipLb = 155, sent low byte first. The hex text is padded to the four digits the
+        ' loop reads, so inputs above 61439 keep their leading zeros.
         spsf = 65535 - spsf
-        cs = Hex(spsf)
+        cs = Microsoft.VisualBasic.Right("000" & Hex(spsf), 4)
         For intCount = 1 To 4
             holps = Mid(cs, intCount, 1)
             If holps = "F" Then
@@ -396,7 +401,7 @@ Partial Class frmHOME
             Wait()
             Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 14)
+            ReadReply(14)
             Wait()
             Wait()
             spud = rcvBuf(9)
@@ -422,7 +427,7 @@ Partial Class frmHOME
             Wait()
             Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 15)
+            ReadReply(15)
             Wait()
             Wait()
             spud = rcvBuf(10)

@@ -19,9 +19,20 @@ Partial Friend Class frmHOME
         ' place of the 384.
         cs = VB.Hex(1361 + total)
         
+        ' The address bytes are set here as in the other commands, so none is left over from the
+        ' previous one.
         If optGroup.Checked = True Then
             cs = VB.Hex(1742 + Totalg)
+            intAH = v(1)
+            intAM = v(2)
+            intAL = v(3)
+            t(1) = 255
+            t(2) = 255
+            t(3) = 255
 		Else
+            intAH = 128
+            intAM = 128
+            intAL = 128
 		End If
         ' b takes the hex digits of the sum from index 1 up. checkSum must run after this and
         ' before c(1) and c(2) are copied into the frame.
@@ -127,12 +138,11 @@ Partial Friend Class frmHOME
         Dim a As Double
         
 		a = Val(txtNBL.Text)
-		' Example: 1000 gives 64535, hex "FC17", so ipHb is 252 and ipLb is 23. Only inputs from 0
-		' to 61439 give the exactly four digits parsed below. A position that matches no digit
-		' keeps its earlier value.
+		' Example: 1000 gives 64535, hex "FC17", so ipHb is 252 and ipLb is 23. The hex text is
+		' padded to the four digits parsed below, so inputs above 61439 keep their leading zeros.
 		a = 65535 - a
         
-        cs = VB.Hex(a)
+        cs = VB.Right("000" & VB.Hex(a), 4)
         For intCount = 1 To 4
             CI = VB.Mid(cs, intCount, 1)
             If CI = "F" Then

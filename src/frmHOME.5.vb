@@ -23,6 +23,7 @@ Partial Friend Class frmHOME
 		Next i
 		
 		lblError.Text = ""
+		SerialPort1.DiscardInBuffer()
 		
 		' Base 960 is the byte sum of the fixed header: 0x4F + 0xF4 + 0xFD + 3 × 0x80 = 79 + 244 +
 		' 253 + 384. The address bytes in t add total. Each later request lowers both the first
@@ -55,10 +56,10 @@ Partial Friend Class frmHOME
 		Wait()
 		Wait()
 		
-		' On timeout Read throws, and On Error sends control to the handler, which skips every
-		' later request.
+		' When the reply is not all in on time ReadReply throws, and On Error sends control to the
+		' handler, which skips every later request.
 		SerialPort1.ReadTimeout = 200
-		SerialPort1.Read(rcvBuf, 0, 15)
+		ReadReply(15)
 		
 		' Reply bytes 9 to 12 hold the value low byte first, inverted. For example FF FE FF FF
 		' gives 4294967295 - 4294967039 = 256.
@@ -101,7 +102,7 @@ Partial Friend Class frmHOME
 		Wait()
 		
 		SerialPort1.ReadTimeout = 200
-		SerialPort1.Read(rcvBuf, 0, 15)
+		ReadReply(15)
 		
 		limitl = rcvBuf(9)
 		limith = rcvBuf(10)
@@ -142,7 +143,7 @@ Partial Friend Class frmHOME
 		Wait()
 		
 		SerialPort1.ReadTimeout = 200
-		SerialPort1.Read(rcvBuf, 0, 15)
+		ReadReply(15)
 		
 		limitl = rcvBuf(9)
 		limith = rcvBuf(10)
@@ -185,7 +186,7 @@ Partial Friend Class frmHOME
 		Wait()
 		
 		SerialPort1.ReadTimeout = 200
-		SerialPort1.Read(rcvBuf, 0, 15)
+		ReadReply(15)
 		
 		limitl = rcvBuf(9)
 		limith = rcvBuf(10)
@@ -226,7 +227,7 @@ Partial Friend Class frmHOME
 		
 		SerialPort1.ReadTimeout = 200
 		' Only bytes 9 and 10 are used from here on, so 13 bytes are read instead of 15.
-		SerialPort1.Read(rcvBuf, 0, 13)
+		ReadReply(13)
 		
 		limitl = rcvBuf(9)
 		limith = rcvBuf(10)
@@ -261,7 +262,7 @@ Partial Friend Class frmHOME
 		Wait()
 		
 		SerialPort1.ReadTimeout = 200
-		SerialPort1.Read(rcvBuf, 0, 13)
+		ReadReply(13)
 		
 		limitl = rcvBuf(9)
 		limith = rcvBuf(10)
@@ -296,7 +297,7 @@ Partial Friend Class frmHOME
 		Wait()
 		
 		SerialPort1.ReadTimeout = 200
-		SerialPort1.Read(rcvBuf, 0, 13)
+		ReadReply(13)
 		
 		limitl = rcvBuf(9)
 		limith = rcvBuf(10)
@@ -390,10 +391,10 @@ cmdRead_Click_Error:
 		' Position values are sent inverted. Input 100 gives 65435, which is FF9B in hex.
 		ip = 65535.0# - ip
 		
-		cs = Hex$(ip)
+		cs = Microsoft.VisualBasic.Right("000" & Hex$(ip), 4)
 		intCount = 1
-		' Reads exactly four hex digits. The first two form ipHb and the last two form ipLb; FF9B
-		' gives 255 and 155.
+		' Reads exactly four hex digits, padded above for positions over 61439. The first two
+		' form ipHb and the last two form ipLb; FF9B gives 255 and 155.
 		For intCount = 1 To 4
 			ips = Mid(cs, intCount, 1)
 			If ips = "F" Then

@@ -582,10 +582,10 @@ Partial Friend Class frmHOME
         On Error GoTo 91
         total = 0
         strMotorAddress = "" ' Reset Motor Addr to "" string of data read from motor
-        ' Read throws TimeoutException when no byte arrives within 200 ms. That also ends at label
-        ' 91 with nothing shown.
+        ' ReadReply throws TimeoutException when the 11 bytes are not all in within 200 ms. That
+        ' also ends at label 91 with nothing shown.
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 11) ' Read in Slave Addr (Console Addr)
+        ReadReply(11) ' Read in Slave Addr (Console Addr)
         strInput = "" ' reset read in buffer
 
         Dim intStart As Integer

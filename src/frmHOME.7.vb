@@ -97,12 +97,23 @@ Partial Friend Class frmHOME
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Reads an n-byte reply into rcvBuf from index 0. The reply may come in pieces: each Read
+    ''' waits up to ReadTimeout for the next one and throws TimeoutException when it is late.
+    ''' </summary>
+    Public Sub ReadReply(ByVal n As Integer)
+        Dim got As Integer
+        Do While got < n
+            got = got + SerialPort1.Read(rcvBuf, got, n - got)
+        Loop
+    End Sub
+
     Sub GetGroupAddress()
         lblGA.Text = "" ' no label
 
         On Error GoTo Err_Renamed
-        ' This replaces the GoTo above. Failures in the loop are skipped rather than reaching
-        ' Err_Renamed.
+        ' This replaces the GoTo above. Failures in the loop are skipped, but an entry whose
+        ' reply failed goes to Err_Renamed, so the caller can try again.
         On Error Resume Next
         Dim intEntry1 As Short 'get current setting for this entry on motor
         Dim totalEntry As Double
@@ -155,9 +166,9 @@ Partial Friend Class frmHOME
             Wait()
             'must read in opth highest, higher, high, middle, low, lower, lowest
             SerialPort1.ReadTimeout = 200
-            ' Read returns whatever has arrived, up to 15 bytes. The indexes below assume the
-            ' full reply came in during the three waits.
-            SerialPort1.Read(rcvBuf, 0, 15)
+            ' ReadReply waits for all 15 bytes; a late reply is not decoded.
+            ReadReply(15)
+            If Err.Number <> 0 Then GoTo Err_Renamed
 
 
             ' The port is closed and reopened between entries. It ends each pass open.
@@ -246,7 +257,7 @@ Err_Renamed:
         Wait()
 
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 27)
+        ReadReply(27)
 
         ' Bytes 9-24 hold 16 label characters, each stored inverted. For example, &HBE gives
         ' 255-190=65, which is "A".
@@ -304,7 +315,7 @@ Err_Renamed:
         Wait()
 
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         Dim lock As String
 
         ' Byte 13 is shown raw after inversion. Byte 9 carries the lock flag.
@@ -353,7 +364,7 @@ errGetLockStatus:
         Wait()
 
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 12)
+        ReadReply(12)
         Dim lock As String
 
         lock = rcvBuf(9)
@@ -435,12 +446,11 @@ errGetLockStatusST30:
             ' The device takes the position with its bits inverted. For example, 100 gives
             ' 65435 = &HFF9B, so ipHb=&HFF and ipLb=&H9B.
             intIppL = 65535 - txtIP(intNAD).Text ' they reversed the count on the >putty stuff by the byte
-            ipNAD = Hex(intIppL)
+            ipNAD = Microsoft.VisualBasic.Right("000" & Hex(intIppL), 4)
 
             'START convert
             For intCount = 1 To 4
-                ' Positions above 61439 give fewer than four hex digits. Mid then returns "",
-                ' which ends the sub through the invalid-hex branch.
+                ' ipNAD is padded to four hex digits, so positions above 61439 convert too.
                 strThisAddress = Mid(ipNAD, intCount, 1)
                 If strThisAddress = "F" Then intIPa(intCount) = 15
                 If strThisAddress = "E" Then intIPa(intCount) = 14

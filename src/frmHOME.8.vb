@@ -84,9 +84,14 @@ JUMPOUT:
 		txtAUTO.Text = "Motor Addresses" & vbCrLf
 		
 		SerialPort1.ReadTimeout = 25 * X
-		' Each motor answers with an 11-byte record, so X records are read at once, with 25 ms of
-		' timeout allowed per record.
-		SerialPort1.Read(rcvBuf, 0, X * 11)
+		' Each motor answers with an 11-byte record, so X records are read, with 25 ms of timeout
+		' allowed per piece. The buffer is zeroed first: records that do not come end the list
+		' instead of showing old bytes, and only when none comes is it a data error.
+		Array.Clear(rcvBuf, 0, X * 11)
+		On Error Resume Next
+		ReadReply(X * 11)
+		If Err.Number <> 0 And rcvBuf(0) = 0 Then GoTo tmrAutoTimeout
+		On Error GoTo tmrAutoTimeout
 		
 		For intCount2 = 0 To X - 1
 			For intCount = 1 To 3
@@ -224,8 +229,11 @@ weirderror:
 		If txtAddress.Text = strTempAddr Then GoTo JUMPOUT
 		optSingle.Checked = False
 		
-		' The motor controls stay disabled until a new address is selected and parsed.
+		' The motor controls stay disabled until a new address is selected and parsed. All three
+		' address bytes are cleared, which also stops position polling.
 		t(1) = 0
+		t(2) = 0
+		t(3) = 0
 		For intCount = 0 To 12
 			cmdMovement(intCount).Enabled = False
 		Next intCount
@@ -285,8 +293,9 @@ JUMPOUT:
 	
 	
 	Public Sub HOME(ByRef OO As String)
-		Dim frmTemps As Object
-		Dim timerF As Object
+		' The torque (temperature) and speed-timing frames, which the names stand for here.
+		Dim frmTemps As Object = fmTORQUE
+		Dim timerF As Object = frmILT
 		' Option Strict Off converts OO to Boolean, so it must read "True" or "False".
 		fraAddressing.Visible = OO
 		frmLabel.Visible = OO
@@ -442,8 +451,8 @@ ERR_Renamed:
 		Dim sum As Short
 		Dim Obuff() As Byte
 		Dim Sbuff() As Byte
-		' Any failed step is skipped silently, so the remaining bytes are still written.
-		On Error Resume Next
+		' A failed step stops the frame and shows "Error".
+		On Error GoTo setIDErr
 		
 		
 		lblEid.Text = ""
@@ -485,6 +494,11 @@ ERR_Renamed:
 				Wait()
 				Me.Cursor = System.Windows.Forms.Cursors.Default
 		End Select
+		Exit Sub
+setIDErr:
+		Beep()
+		lblEid.Text = "Error"
+		Me.Cursor = System.Windows.Forms.Cursors.Default
 	End Sub
 	
 	Private Sub txtMotorlabel_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMotorlabel.TextChanged

@@ -141,7 +141,7 @@ Partial Friend Class frmHOME
     ' A timeout jumps to PPERR_Renamed, which only restores the cursor. Any box not yet written
     ' keeps its previous text.
     SerialPort1.ReadTimeout = 200
-    SerialPort1.Read(rcvBuf, 0, 15)
+    ReadReply(15)
 
     ' The limit reply carries the value in bytes 11 and 12. The pulse reply read below uses bytes
     ' 9 and 10.
@@ -178,7 +178,7 @@ Partial Friend Class frmHOME
     Wait()
     Wait()
     SerialPort1.ReadTimeout = 200
-    SerialPort1.Read(rcvBuf, 0, 16)
+    ReadReply(16)
 
     pulsel = rcvBuf(9)
     pulseh = rcvBuf(10)
@@ -198,8 +198,9 @@ PPERR_Renamed:
   End Sub
   Public Sub GetIPsST50()
     lblEIP.Text = ""
-    ' With Resume Next, a timeout or a failed step does not stop the loop. The box for that
-    ' position is then filled from whatever rcvBuf already holds.
+    ' With Resume Next, a failed step does not stop the loop (Open fails on a port that is
+    ' already open), but a reply that does not come ends in IPSERR instead of filling the box
+    ' from whatever rcvBuf already holds.
     On Error Resume Next
     lblError.Text = ""
     Dim pulseh As Double
@@ -256,7 +257,9 @@ PPERR_Renamed:
       Wait()
       Wait()
       SerialPort1.ReadTimeout = 200
-      SerialPort1.Read(rcvBuf, 0, 15)
+      Err.Clear()
+      ReadReply(15)
+      If Err.Number <> 0 Then GoTo IPSERR
       ipL = rcvBuf(10)
       pulseh = rcvBuf(11)
       pulseh = pulseh * 256

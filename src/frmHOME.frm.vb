@@ -37,10 +37,10 @@ Partial Friend Class frmHOME
 		' 65535 - value is the 16-bit ones' complement of the count. For example, 1000 pulses
 		' gives 64535 = FC17, so ipHb = 252 and ipLb = 23.
 		Value = 65535 - Value
-		cs = Hex(Value)
+		cs = VB.Right("000" & Hex(Value), 4)
 		
-		' Only counts from 0 to 61439 give four hex digits (4096 = 1000 hex and up), so every
-		' intIPa entry is set by this loop.
+		' The hex text is padded to four digits, so counts above 61439 (below 1000 hex once
+		' inverted) set every intIPa entry too.
 		For intCount = 1 To 4
 			Results = Mid(cs, intCount, 1)
 			If Results = "F" Then
@@ -271,7 +271,7 @@ Partial Friend Class frmHOME
 		End If
 		Value = Val(txtPD.Text)
 		Value = 65535 - Value
-		cs = Hex(Value)
+		cs = VB.Right("000" & Hex(Value), 4)
 		
 		For intCount = 1 To 4
 			Results = Mid(cs, intCount, 1)
@@ -379,7 +379,7 @@ Partial Friend Class frmHOME
 		
 		Value = Val(txtPU.Text)
 		Value = 65535 - Value
-		cs = Hex(Value)
+		cs = VB.Right("000" & Hex(Value), 4)
 		
 		For intCount = 1 To 4
 			Results = Mid(cs, intCount, 1)
@@ -485,7 +485,7 @@ Partial Friend Class frmHOME
 		
 		Value = Val(txtEIP.Text)
 		Value = 65535 - Value
-		cs = Hex(Value)
+		cs = VB.Right("000" & Hex(Value), 4)
 		
 		For intCount = 1 To 4
 			Results = Mid(cs, intCount, 1)

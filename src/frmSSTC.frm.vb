@@ -26,7 +26,8 @@ Partial Friend Class frmHOME
 			lblError.Text = "Invalid Address, Must be 6-bytes"
 		End If
 
-		' The "ERROR" text set above also acts as the flag for disabling every command control.
+		' The "ERROR" text set above also acts as the flag for disabling every command control
+		' and sending nothing.
 		Select Case txtAddress.Text
 			Case "ERROR"
 				Beep()
@@ -103,6 +104,8 @@ Partial Friend Class frmHOME
 				txtDIP.Enabled = False
 				txtIPP.Enabled = False
 				txtP.Enabled = False
+				' No frame is sent to an invalid address.
+				Exit Sub
 
 			Case Else
 				txtAddress.BackColor = ColorTranslator.FromOle(WHITE)
