@@ -90,6 +90,16 @@ InLoop:
         nowTick = GetTickCount
         If nowTick <= goTick Then GoTo InLoop
     End Sub
+    ''' <summary>
+    ''' Reads an n-byte reply into rcvBuf from index 0. The reply may come in pieces: each Read
+    ''' waits up to ReadTimeout for the next one and throws TimeoutException when it is late.
+    ''' </summary>
+    Sub ReadReply(ByVal n As Integer)
+        Dim got As Integer
+        Do While got < n
+            got = got + SerialPort1.Read(rcvBuf, got, n - got)
+        Loop
+    End Sub
     Sub GetGroupAddress()
         lblGA.Text = ""
         On Error GoTo EndEerr
@@ -137,7 +147,8 @@ InLoop:
             Wait()
             Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 15)
+            ReadReply(15)
+            If Err.Number <> 0 Then GoTo EndEerr
             SerialPort1.Close()
             iam = 0
             iap = 0
@@ -190,7 +201,7 @@ EndEerr:
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 27)
+        ReadReply(27)
         ' Reply bytes 9 to 24 hold the 16-character label, each stored as 255 minus the character
         ' code. Spaces are shown as dots.
         For ia0 = 9 To 24
@@ -238,7 +249,7 @@ EndEerr:
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         ' Byte 13, complemented, is shown as is. Byte 9, complemented, gives the lock state, and
         ' values other than 0 or 1 leave the label blank.
         intLock = rcvBuf(13)
@@ -275,7 +286,7 @@ EndEerr:
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 12)
+        ReadReply(12)
         intLock = rcvBuf(9)
         intLock = 255 - intLock
         txtLock.Text = intLock
@@ -293,13 +304,13 @@ EndEerr:
         Dim i As Object
         On Error GoTo EndEerr
         ' When intFlag is 1, the positions the user typed are kept. Otherwise evenly spaced
-        ' positions are filled in: intIpp = 100 with intNIPs = 2 gives 100, 200, 300.
+        ' positions are filled in: intIpp = 100 with h = 2 gives 100, 200, 300.
         If intFlag = 1 Then
         Else
             For i = 0 To 15
                 txtIP(i).Text = ""
             Next
-            For i = 0 To intNIPs
+            For i = 0 To h
                 txtIP(i).Text = intIpp + (i * intIpp)
             Next
         End If
@@ -320,7 +331,7 @@ EndEerr:
             intAM = &H80
             intAL = &H80
         End If
-        For i = 0 To intNIPs
+        For i = 0 To h
             If txtIP(i).Text = "" Then GoTo Skip
             If txtIP(i).Text = "None" Then GoTo Skip
             If optGroup.Checked = True Then GoTo jim
@@ -332,10 +343,10 @@ EndEerr:
             End If
 jim:
             ' The position is sent as 65535 minus the value. For example, 1000 gives 64535 =
-            ' "FC17", so ipHb = 252 and ipLb = 23. A value above 61439 yields fewer than four hex
-            ' digits, and the empty digit hits Case Else.
+            ' "FC17", so ipHb = 252 and ipLb = 23. The hex text is padded to four digits, so
+            ' 61440 gives 4095 = "0FFF".
             intIppL = 65535 - txtIP(i).Text
-            ipNAD = Hex(intIppL)
+            ipNAD = Microsoft.VisualBasic.Right("000" & Hex(intIppL), 4)
             For intCount = 1 To 4
                 Dim ipD As String
                 ipD = Mid(ipNAD, intCount, 1)
@@ -425,7 +436,7 @@ EndEerr:
             txtAddress.Text = strManInput
         Else
             For intCount = 1 To 6
-                strAddrSing(intCount) = UCase(Mid(thing.Text, intCount, 1))
+                strAddrSing(intCount) = UCase(Mid(txtAddress.Text, intCount, 1))
                 strManInput = strManInput & strAddrSing(intCount)
             Next
         End If

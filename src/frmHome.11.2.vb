@@ -77,11 +77,16 @@ Partial Friend Class frmHome
         Y = 1
         txtAUTO.Visible = True
         txtAUTO.Text = "Motor Addresses" & vbNewLine
-        ' The read timeout allows 25 ms for each expected motor. A timeout raises an error and
-        ' jumps to tmrAutoTimeout.
+        ' The read timeout allows 25 ms for each piece of the replies. A timeout before any reply
+        ' came raises an error and jumps to tmrAutoTimeout.
         SerialPort1.ReadTimeout = 25 * X
-        ' Each motor reply is 11 bytes long, so X replies take X * 11 bytes in rcvBuf.
-        SerialPort1.Read(rcvBuf, 0, X * 11)
+        ' Each motor reply is 11 bytes long, so X replies take X * 11 bytes in rcvBuf. The buffer
+        ' is zeroed first, so replies that do not come end the list instead of showing old bytes.
+        Array.Clear(rcvBuf, 0, X * 11)
+        On Error Resume Next
+        ReadReply(X * 11)
+        If Err.Number <> 0 And rcvBuf(0) = 0 Then GoTo tmrAutoTimeout
+        On Error GoTo tmrAutoTimeout
         For u = 0 To X - 1
             intCount = 1
             Do While intCount <= 3
@@ -199,8 +204,11 @@ readPosition:
         ' Re-entering the stored address keeps the current selection and its buttons.
         If txtAddress.Text = strTempAddr Then Exit Sub
         ' Any other address needs to be selected again before the commands below are enabled.
+        ' All three address bytes are cleared, which also stops position polling.
         optSingle.Checked = False
         t(1) = 0
+        t(2) = 0
+        t(3) = 0
         For intCount = 0 To 12
             cmdMovement.Item(intCount).Enabled = False
         Next intCount
@@ -245,8 +253,9 @@ readPosition:
         fraMovement.Visible = OO
         frmIPs.Visible = OO
         frmGroupAddr.Visible = OO
-        Dim objFrameA As Object
-        Dim objFrameB As Object
+        ' The torque (temperature) and speed-timing frames, which the names stand for here.
+        Dim objFrameA As Object = fmTORQUE
+        Dim objFrameB As Object = frmILT
         objFrameA.Visible = OO
         objFrameB.Visible = OO
         frmLock.Visible = OO
@@ -388,8 +397,8 @@ ERROR_GA_SET:
     ''' Index 0 reads the label back from the motor. Index 1 writes the label text to it.
     ''' </summary>
     Sub setID(ByRef Index As Short)
-        ' Errors are skipped and sending carries on, so a failed write shows no message.
-        On Error Resume Next
+        ' A failed step stops the frame and shows "Error".
+        On Error GoTo setIDErr
         Dim n As Short
         Dim intChar As Short
         Dim varb() As Byte
@@ -449,6 +458,11 @@ ERROR_GA_SET:
                 Exit Sub
 
         End Select
+        Exit Sub
+setIDErr:
+        Beep()
+        lblEid.Text = "Error"
+        Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
     Private Sub txtMotorlabel_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMotorlabel.TextChanged
         Dim HU As Short

@@ -91,7 +91,7 @@ Partial Friend Class frmHome
         ' The Wait calls give the motor time to reply before the 200 ms read timeout starts.
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(11)
         ' The reply holds a 16-bit value stored inverted: value = 65535 - (high*256 + low). For
         ' example, high FF and low 10 give 239, and both bytes 00 give 65535.
@@ -103,7 +103,7 @@ Partial Friend Class frmHome
 
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 16)
+        ReadReply(16)
         ' This reply puts the value two bytes earlier than the limit reply above.
         pulsel = rcvBuf(9)
         pulseh = rcvBuf(10) : pulseh = pulseh * 256 : pulseh = 65535 - pulseh - pulsel
@@ -119,7 +119,8 @@ abc:    Cursor = System.Windows.Forms.Cursors.Default
 
     Public Sub GetIPsST50()
         lblEIP.Text = ""
-        ' Errors do not stop the loop, so all 16 slots are still requested.
+        ' Errors do not stop the loop (Open fails on a port that is already open), but a reply
+        ' that does not come ends in IPSERR instead of filling the box from old bytes.
         On Error Resume Next
 
         lblError.Text = ""
@@ -137,7 +138,9 @@ abc:    Cursor = System.Windows.Forms.Cursors.Default
             Wait() : Wait()
             SerialPort1.ReadTimeout = 200
 
-            SerialPort1.Read(rcvBuf, 0, 15)
+            Err.Clear()
+            ReadReply(15)
+            If Err.Number <> 0 Then GoTo IPSERR
             ipLow = rcvBuf(10) : ipValue = rcvBuf(11) : ipValue = ipValue * 256 : ipValue = 65535 - ipValue - ipLow
             ' 65535 is read as an empty slot.
             If ipValue <> 65535 Then
@@ -154,6 +157,13 @@ abc:    Cursor = System.Windows.Forms.Cursors.Default
         On Error GoTo 0
         Exit Sub
 
+IPSERR:
+        Beep()
+        Beep()
+        intData = intData + 1
+        lblEIP.Text = "Error"
+        Cursor = System.Windows.Forms.Cursors.Default
+        On Error GoTo 0
     End Sub
 
     Private Sub portsCB_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles portsCB.SelectedIndexChanged

@@ -153,12 +153,13 @@ L0:
 
     ''' <summary>
     ''' Only exactly six characters are converted. Any other length unchecks and disables the single
-    ''' and group options, and an empty box re-enables cmdGetAddress.
+    ''' and group options, and an empty box re-enables cmdGetAddress while connected.
     ''' </summary>
     Private Sub txtBOTH_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBOTH.TextChanged
         Dim temp As Short
 
-        If Len(txtBOTH.Text) = 0 Then cmdGetAddress.Enabled = True
+        ' Cleared while disconnecting, the box leaves Get Address disabled.
+        If Len(txtBOTH.Text) = 0 And blnConnected Then cmdGetAddress.Enabled = True
         If Len(txtBOTH.Text) = 6 Then
             optGroup.Enabled = True
             optSingle.Enabled = True
@@ -259,13 +260,12 @@ L0:
             ' The constants are the byte sums of the fixed parts of the frame. In group mode
             ' 229+242+255+255+255+255+253+255 = 1999. In single mode, with 128,128,128 as the
             ' address, the sum is 1618. Totalg and total then have to cover the bytes that vary.
-            ' CStr passes decimal digits.
-            cs = CStr(1999 + Totalg)
+            cs = Hex(1999 + Totalg)
         Else
             intAH = 128
             intAM = 128
             intAL = 128
-            cs = CStr(1618 + total)
+            cs = Hex(1618 + total)
         End If
         ' b(1..n) receives one character of cs each before checkSum is called.
         For intCount = 1 To Len(cs)
@@ -279,8 +279,9 @@ L0:
     Private Sub getT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles getT.Click
         On Error Resume Next
         SerialPort1.Open()
-        ' Hex here, not CStr. 1096 is 213+244+255+128+128+128, which Hex renders as "448" when
-        ' total is 0.
+        ' 1096 is 213+244+255+128+128+128, which Hex renders as "448" when total is 0. The port
+        ' is closed after the write only when the form is not connected, so later commands still
+        ' reach it.
         cs = Hex(1096 + total)
         For intCount = 1 To Len(cs)
             b(intCount) = Mid(cs, intCount, 1)
@@ -288,7 +289,7 @@ L0:
         checkSum()
         Dim b1() As Byte = {213, 244, 255, 128, 128, 128, t(1), t(2), t(3), c(1), c(2)}
         SerialPort1.Write(b1, 0, 11)
-        SerialPort1.Close()
+        If Not blnConnected Then SerialPort1.Close()
     End Sub
 
     Private Sub setTH_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles setTH.Click
@@ -303,12 +304,12 @@ L0:
             t(3) = 255
             ' 1998 and 1617 are one less than in setTL because the last data byte here is 254
             ' instead of 255.
-            cs = CStr(1998 + Totalg)
+            cs = Hex(1998 + Totalg)
         Else
             intAH = 128
             intAM = 128
             intAL = 128
-            cs = CStr(1617 + total)
+            cs = Hex(1617 + total)
         End If
         For intCount = 1 To Len(cs)
             b(intCount) = Mid(cs, intCount, 1)
@@ -335,12 +336,12 @@ L0:
             t(3) = 255
             ' 2000 and 1619 are one more than in setTL because the data bytes 254,255 sum one
             ' higher than 253,255.
-            cs = CStr(2000 + Totalg)
+            cs = Hex(2000 + Totalg)
         Else
             intAH = 128
             intAM = 128
             intAL = 128
-            cs = CStr(1619 + total)
+            cs = Hex(1619 + total)
         End If
         For intCount = 1 To Len(cs)
             b(intCount) = Mid(cs, intCount, 1)
@@ -463,10 +464,12 @@ L0:
             Wait()
             Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 16)
+            ReadReply(16)
             ' Reply byte 11 of 155 or 255 is taken as being at a limit. Anything else turns the
             ' adjust controls back off.
             pulsel = rcvBuf(11)
+            ' A reply that did not come gives no status, so the mode is not enabled.
+            If Err.Number <> 0 Then pulsel = 0
             If pulsel = 155 Then
             Else
                 If pulsel = 255 Then
@@ -569,10 +572,10 @@ L0:
             Wait()
             Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 16)
-            ' Bytes 9 to 13 of the reply all zero are reported as a reset motor. The reset
-            ' controls below are enabled either way.
-            If rcvBuf(9) = 0 Then
+            ReadReply(16)
+            ' Bytes 9 to 13 of the reply all zero are reported as a reset motor; a reply that did
+            ' not come says nothing. The reset controls below are enabled either way.
+            If rcvBuf(9) = 0 And Err.Number = 0 Then
                 If rcvBuf(10) = 0 Then
                     If rcvBuf(11) = 0 Then
                         If rcvBuf(12) = 0 Then

@@ -13,10 +13,13 @@ Partial Friend Class frmHome
         Exit Sub
 Failure:
         Beep()
-        txtEIP.Text = "1"
+        txtDIP.Text = "1"
     End Sub
 
     Private Sub cmdUN_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdUN.Click
+        ' A failed write or a lock value that does not fit its byte goes to Failure, which shows
+        ' "Error" and restores the cursor.
+        On Error GoTo Failure
         lblELo.Text = ""
         ' This drops any bytes left from earlier replies, so the status read at the end sees only
         ' replies to these frames.
@@ -118,6 +121,13 @@ Failure:
             End If
             Cursor = System.Windows.Forms.Cursors.Default
         End If
+        Exit Sub
+
+Failure:
+        Beep()
+        Beep()
+        lblELo.Text = "Error"
+        Cursor = System.Windows.Forms.Cursors.Default
     End Sub
 
     Private Sub txtLock_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtLock.TextChanged
@@ -129,17 +139,15 @@ Failure:
         If txtLock.Text = "  " Then txtLock.Text = 1
         If txtLock.Text = "   " Then txtLock.Text = 1
 
-        ' Text is turned into a number for this comparison. Text that is not numeric goes to
-        ' Failure, which puts "1" back into the box.
+        ' Text is turned into a number for this comparison. Text that is not numeric, or a value
+        ' outside 0 to 255, goes to Failure, which puts "1" back into the box.
         If txtLock.Text = 0 Then
             Exit Sub
         End If
 
-        If txtLock.Text > 0 Or txtLock.Text < 255 Then
+        If txtLock.Text > 0 And txtLock.Text < 256 Then
             Exit Sub
         End If
-
-        Exit Sub
 
 Failure:
         Beep()
@@ -159,6 +167,7 @@ Failure:
             txtGroupAddr(i).Text = "***"
         Next i
         lblError.Text = ""
+        SerialPort1.DiscardInBuffer()
 
         'Get reed trip limit
         cs = Hex(954 + total)      'ST50 DIP 1 
@@ -177,9 +186,9 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        ' A Read that gets no data within the 200 ms timeout raises an error, which jumps to
+        ' A reply that is not all in within the 200 ms timeout raises an error, which jumps to
         ' Failure. The boxes not yet filled keep "***". rcvBuf must hold at least 15 bytes.
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         ' limith and limitl are Object, so the multiplication is late-bound at run time.
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         limitr = rcvBuf(11) : limitr = limitr * 65536
@@ -203,7 +212,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         limitr = rcvBuf(11) : limitr = limitr * 65536
         limit32 = rcvBuf(12) : limit32 = limit32 * 16777216
@@ -226,7 +235,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         ' This is 65535 minus the little-endian 16-bit value in bytes 9 and 10. For example, bytes
         ' 10 and 0 show 65525.
@@ -253,7 +262,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(11).Text = (65535 - limith) - limitl
         limitr = rcvBuf(11)
@@ -277,7 +286,7 @@ Failure:
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
         ' Only bytes 9 and 10 are used from these shorter replies, so 13 bytes cover them.
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(13).Text = (65535 - limith) - limitl
 
@@ -297,7 +306,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(14).Text = (65535 - limith) - limitl
 
@@ -317,7 +326,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(15).Text = (65535 - limith) - limitl
 
@@ -341,6 +350,7 @@ Failure:
             txtGroupAddr(i).Text = "***"
         Next i
         lblError.Text = ""
+        SerialPort1.DiscardInBuffer()
 
         'Get reed trip limit
         cs = Hex(955 + total)      'LS50 addr 1
@@ -359,7 +369,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
 
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         limitr = rcvBuf(11) : limitr = limitr * 65536
@@ -384,7 +394,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(11).Text = (65535 - limith) - limitl
         limitr = rcvBuf(11)
@@ -406,7 +416,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(13).Text = (65535 - limith) - limitl
 
@@ -426,7 +436,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(14).Text = (65535 - limith) - limitl
 
@@ -445,7 +455,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(15).Text = (65535 - limith) - limitl
 
@@ -468,7 +478,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         limitr = rcvBuf(11) : limitr = limitr * 65536
         limit32 = rcvBuf(12) : limit32 = limit32 * 16777216
@@ -490,7 +500,7 @@ Failure:
         Wait()
         'Show reed trip count for moter
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
         limitl = rcvBuf(9) : limith = rcvBuf(10) : limith = limith * 256
         txtGroupAddr(9).Text = (65535 - limith) - limitl
         limitr = rcvBuf(11)

@@ -6,6 +6,7 @@ Partial Friend Class frmHome
 
     Private Sub cmdLSU_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim i As Object
+        On Error GoTo cmdLSU_Click_Error
         l1.Visible = True
         l2.Visible = True
         l3.Visible = True
@@ -37,10 +38,9 @@ Partial Friend Class frmHome
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
 
-        ' If nothing arrives within 200 ms, Read throws TimeoutException. This handler has no
-        ' error trap, so the exception leaves the method. Read can also return fewer than 15
-        ' bytes.
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ' If a reply, or a piece of it, is more than 200 ms late, ReadReply throws
+        ' TimeoutException and the handler beeps; the boxes not yet read keep their text.
+        ReadReply(15)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -64,7 +64,7 @@ Partial Friend Class frmHome
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
 
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -89,7 +89,7 @@ Partial Friend Class frmHome
         SerialPort1.Write(g2, 0, 11)
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -104,7 +104,7 @@ Partial Friend Class frmHome
         SerialPort1.Write(g3, 0, 11)
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
         limith = limith * 256
@@ -119,7 +119,7 @@ Partial Friend Class frmHome
         SerialPort1.Write(g4, 0, 11)
         Wait() : Wait() : Wait() : Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -130,6 +130,9 @@ Partial Friend Class frmHome
         txtGroupAddr(9).Text = "n/a"
         txtGroupAddr(10).Text = "n/a"
         '------------------
+        Exit Sub
+cmdLSU_Click_Error:
+        Beep()
     End Sub
 
     Private Sub cmdDMS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDMS.Click
@@ -152,10 +155,9 @@ Partial Friend Class frmHome
 
         s2 = Val(txtPD.Text)
         s2 = 65535 - s2
-        cs = Hex(s2)
-        ' Reads exactly four hex digits. Hex(s2) has four only when txtPD is 0 to 61439. With
-        ' fewer digits, Mid returns "", the Else branch runs, and that intIPa slot keeps its value
-        ' from an earlier call.
+        cs = Microsoft.VisualBasic.Right("000" & Hex(s2), 4)
+        ' Reads exactly four hex digits; the padding above keeps them in place for txtPD above
+        ' 61439.
         For intCount = 1 To 4
             ss = Mid(cs, intCount, 1)
             If ss = "F" Then
@@ -397,7 +399,7 @@ Partial Friend Class frmHome
             SerialPort1.Write(gs1, 0, 11)
             Wait() : Wait() : Wait() : Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 14)
+            ReadReply(14)
             Wait() : Wait()
             spud = rcvBuf(9)
             sps = rcvBuf(11)
@@ -419,7 +421,7 @@ Partial Friend Class frmHome
             SerialPort1.Write(gs2, 0, 11)
             Wait() : Wait() : Wait() : Wait()
             SerialPort1.ReadTimeout = 200
-            SerialPort1.Read(rcvBuf, 0, 15)
+            ReadReply(15)
             Wait() : Wait()
             ' The ramp reply carries its value at byte 10, not byte 9, and has no slow speed.
             spud = rcvBuf(10)

@@ -30,12 +30,11 @@ Partial Class frmHome
 		' Values are sent as 65535 minus the entry. For 100 pulses this gives 65435, Hex "FF9B",
 		' so ipHb is 255 and ipLb is 155. An empty box reads as 0 and gives FF FF.
 		f = 65535 - f
-		cs = Hex(f)
+		cs = Microsoft.VisualBasic.Right("000" & Hex(f), 4)
 		intCount = 1
 
-		' Exactly four hex digits are read. An entry above 61439 yields fewer than four, and the
-		' missing positions keep whatever intIPa held from the previous command. A negative entry
-		' yields five digits, of which only the first four are used.
+		' Exactly four hex digits are read; the padding above keeps them in place for an entry
+		' above 61439.
 		Do While intCount <= 4
 			g = Mid(cs, intCount, 1)
 			If g = "F" Then
@@ -87,7 +86,7 @@ Partial Class frmHome
 		' the same amount.
 		cs = Hex(1367 + j + ipHb + ipLb + total)
 		If optGroup.Checked Then
-			cs = Hex(1748 + ipHb + ipLb + Totalg)
+			cs = Hex(1748 + j + ipHb + ipLb + Totalg)
 		End If
 		' Each hex digit of the sum goes into b() from index 1 before checkSum() runs. c(1) and
 		' c(2) are then sent as the frame's last two bytes.
@@ -247,7 +246,7 @@ Partial Class frmHome
 		h1 = Val(txtPD.Text)
 		' This uses the same four-digit encoding as the pulse count.
 		h1 = 65535 - h1
-		cs = Hex(h1)
+		cs = Microsoft.VisualBasic.Right("000" & Hex(h1), 4)
 		intCount = 1
 		
 		Do While intCount <= 4
@@ -347,7 +346,7 @@ Partial Class frmHome
 		End If
 		h1 = Val(txtPU.Text)
 		h1 = 65535 - h1
-		cs = Hex(h1)
+		cs = Microsoft.VisualBasic.Right("000" & Hex(h1), 4)
 		intCount = 1
 		
 		Do While intCount <= 4
@@ -444,7 +443,7 @@ Partial Class frmHome
 		End If
 		h1 = Val(txtEIP.Text)
 		h1 = 65535 - h1
-		cs = Hex(h1)
+		cs = Microsoft.VisualBasic.Right("000" & Hex(h1), 4)
 		intCount = 1
 		
 		Do While intCount <= 4

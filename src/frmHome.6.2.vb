@@ -66,6 +66,8 @@ Partial Friend Class frmHome
 				txtDIP.Enabled = False
 				txtIPP.Enabled = False
 				txtP.Enabled = False
+				' Only Clear (12) goes on, to reset the address; no command is sent.
+				If ID <> 12 Then Exit Sub
 			Case Else
 				txtAddress.BackColor = System.Drawing.ColorTranslator.FromOle(&H80000005)
 				txtAddress.Text = UCase(txtAddress.Text)
@@ -294,6 +296,7 @@ Partial Friend Class frmHome
 			Case 5 'Intermed Limit
 				On Error GoTo 7
 				lblError.Text = ""
+				If txtValue(3).Text < 10 Or txtValue(3).Text > 255 Then GoTo 7
 				variable = 255 - txtValue(3).Text
 				cs = Hex(1892 + variable + total)
 				If optGroup.Checked = True Then cs = Hex(2273 + variable + Totalg)
@@ -392,7 +395,7 @@ Partial Friend Class frmHome
 					Exit Sub
 				End If
 6:				intABL = 65535 - Val(txtValue(5).Text)
-				strAB = Right("000" & Hex(intABL), 4)
+				strAB = Microsoft.VisualBasic.Right("000" & Hex(intABL), 4)
 				For intCount = 1 To 4
 					Dim temp1 As String
 					strT(intCount) = Mid(strAB, intCount, 1)
@@ -557,9 +560,10 @@ Partial Friend Class frmHome
 							errFlag = 1
 							Exit Sub
 					End Select
-					' Two characters whose first is not "1" only set errFlag here. Nothing is
-					' sent, and the Else branch below clears the field.
-					If Mid(txtValue(7).Text, 1, 1) <> "1" Then
+					' An entry whose first character is not "1", or longer than two characters,
+					' only sets errFlag here. Nothing is sent, and the Else branch below clears the
+					' field.
+					If Mid(txtValue(7).Text, 1, 1) <> "1" Or Len(txtValue(7).Text) > 2 Then
 						lblError.Text = "ERROR: Must Enter numbers 1 - 16"
 						errFlag = 1
 					End If

@@ -20,9 +20,21 @@ Partial Friend Class frmHome
         ' E0+F3+FF+FF plus the three FF target bytes; total or Totalg adds the rest before the sum
         ' is split into hex digits for checkSum, so changing any fixed byte means changing these
         ' constants.
+        ' The address bytes are set here as in the other commands, so none is left over from the
+        ' previous one.
         cs = Hex$(1361 + total)
         If optGroup.Checked = True Then
             cs = Hex$(1742 + Totalg)
+            intAH = v(1)
+            intAM = v(2)
+            intAL = v(3)
+            t(1) = 255
+            t(2) = 255
+            t(3) = 255
+        Else
+            intAH = 128
+            intAM = 128
+            intAL = 128
         End If 'when multiple NO 
 
         For intCount = 1 To Len(cs)
@@ -124,7 +136,7 @@ Partial Friend Class frmHome
         ' The limit goes out inverted. For example, 1000 becomes 64535, which is hex FC17, so ipHb
         ' = 252 and ipLb = 23.
         itemp = 65535 - itemp
-        cs = Hex(itemp)
+        cs = VB.Right("000" & Hex(itemp), 4)
         'make into an index for hex address 
         For intCount = 1 To 4
             strHex = Mid(cs, intCount, 1)

@@ -48,7 +48,7 @@ Partial Friend Class frmHome
         Wait()
         SerialPort1.ReadTimeout = 200
 
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -80,7 +80,7 @@ Partial Friend Class frmHome
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -110,7 +110,7 @@ Partial Friend Class frmHome
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -142,7 +142,7 @@ Partial Friend Class frmHome
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 15)
+        ReadReply(15)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -173,7 +173,7 @@ Partial Friend Class frmHome
         Wait()
         SerialPort1.ReadTimeout = 200
         ' These replies carry only one 16-bit value, in bytes 9 and 10, so 13 bytes are read.
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -199,7 +199,7 @@ Partial Friend Class frmHome
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -225,7 +225,7 @@ Partial Friend Class frmHome
         Wait()
         Wait()
         SerialPort1.ReadTimeout = 200
-        SerialPort1.Read(rcvBuf, 0, 13)
+        ReadReply(13)
 
         limitl = rcvBuf(9)
         limith = rcvBuf(10)
@@ -294,7 +294,7 @@ error_handler:
         ' FF9B.
         byteR = &HFFFF - byteR
         '*********Convert IP - Start************
-        cs = Hex((byteR))
+        cs = Microsoft.VisualBasic.Right("000" & Hex((byteR)), 4)
         ' Each of the four hex digits becomes its value. With FF9B, ipHb = FF = 255 and ipLb = 9B
         ' = 155.
         For intCount = 1 To 4
@@ -433,7 +433,7 @@ error_handler:
             ' 1878 is the byte sum of EA F0 FF 80 80 80 FF FF FF.
             cs = Hex(1878 + ipHb + total)
             If optGroup.Checked = True Then
-                cs = Hex(2259 + ipHb + ipLb + Totalg)
+                cs = Hex(2259 + ipHb + Totalg)
             Else
             End If
             For intCount = 1 To Len(cs)

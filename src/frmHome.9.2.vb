@@ -150,7 +150,7 @@ Partial Friend Class frmHome
                     cmdGetLock.Enabled = False
                     cmdUN.Enabled = False
                     cmdGetga.Enabled = False
-                    cmdEG.Enabled = True
+                    cmdEG.Enabled = False
                     cmdGetAll.Enabled = False
                     cmdGetPs.Enabled = False
                     cmdSetIPs.Enabled = False
@@ -158,12 +158,12 @@ Partial Friend Class frmHome
                     cmdSetLabel(1).Enabled = False
                     cmdGroupSet.Enabled = False
                     txtMotorlabel.Enabled = False
-                    cmdGS.Enabled = True
-                    cmdSS.Enabled = True
-                    getT.Enabled = True
-                    setTL.Enabled = True
-                    setTH.Enabled = True
-                    setOFF.Enabled = True
+                    cmdGS.Enabled = False
+                    cmdSS.Enabled = False
+                    getT.Enabled = False
+                    setTL.Enabled = False
+                    setTH.Enabled = False
+                    setOFF.Enabled = False
                     cmdIPP.Enabled = False
                     cmdIPT.Enabled = False
                     cmdNIP.Enabled = False
@@ -516,7 +516,7 @@ ErrorHandler:
         SerialPort1.ReadTimeout = 200
         ' rcvBuf must hold at least 11 bytes. Only bytes 3 to 5 are used below, as the three
         ' address bytes.
-        SerialPort1.Read(rcvBuf, 0, 11)
+        ReadReply(11)
 
         strInput = ""
 

@@ -27,7 +27,7 @@ Partial Friend Class frmHOME
 		End If
 
 		' The "ERROR" text set above also acts as the flag for disabling every command control
-		' and sending nothing.
+		' and sending no frame.
 		Select Case txtAddress.Text
 			Case "ERROR"
 				Beep()
@@ -104,8 +104,8 @@ Partial Friend Class frmHOME
 				txtDIP.Enabled = False
 				txtIPP.Enabled = False
 				txtP.Enabled = False
-				' No frame is sent to an invalid address.
-				Exit Sub
+				' No frame is sent to an invalid address; only Clear (12) goes on, to reset it.
+				If Index <> 12 Then Exit Sub
 
 			Case Else
 				txtAddress.BackColor = ColorTranslator.FromOle(WHITE)

@@ -12,10 +12,11 @@ Public Class AddressingTests
             Dim f = rig.Show()
             Assert.Equal("Disconnect", f.cmdCONNECT.Text)
             Assert.True(f.txtBOTH.Enabled And f.cmdGetAddress.Enabled And f.cmdAUTO.Enabled)
+            f.txtBOTH.Text = "123456"
             f.cmdCONNECT.PerformClick()
             Assert.Equal("Disconnected", f.lblCD.Text)
             Assert.Equal("Connect", f.cmdCONNECT.Text)
-            Assert.False(f.txtAddress.Enabled Or f.cmdAUTO.Enabled)
+            Assert.False(f.txtAddress.Enabled Or f.cmdAUTO.Enabled Or f.cmdGetAddress.Enabled)
             Assert.False(f.SerialPort1.IsOpen)
         End Using
     End Sub

@@ -35,6 +35,22 @@ Public Class GroupSpeedTorqueTests
     End Sub
 
     <Fact>
+    Public Sub GroupAndIPReadsThatGetNoAnswerSayErrorInsteadOfShowingOldReplies()
+        Using rig As Rig = SingleRig()
+            Dim f = rig.Form
+            f.cmdGetga.PerformClick()
+            Assert.Equal("", f.lblGA.Text)
+            ' No motor has this address.
+            f.txtBOTH.Text = "654321"
+            f.optSingle.PerformClick()
+            f.cmdGetga.PerformClick()
+            Assert.Equal("Error", f.lblGA.Text)
+            f.cmdGetAll.PerformClick()
+            Assert.Equal("Error", f.lblEIP.Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GroupSetStopsAtAShortOrNonHexBox()
         Using rig As Rig = SingleRig()
             Dim f = rig.Form
@@ -120,7 +136,7 @@ Public Class GroupSpeedTorqueTests
     End Sub
 
     <Fact>
-    Public Sub TorqueFramesSetTheModeAndGetTClosesThePort()
+    Public Sub TorqueFramesSetTheModeAndGetTLeavesThePortOpen()
         Using rig As Rig = SingleRig()
             Dim f = rig.Form
             f.txtMotorlabel.Text = "TORQUE"
@@ -129,7 +145,7 @@ Public Class GroupSpeedTorqueTests
             Assert.True(Rig.Until(Function() rig.BusText.Contains("torque mode low"), 3000), rig.BusText)
             f.getT.PerformClick()
             Assert.True(Rig.Until(Function() rig.BusText.Contains("getT: torque mode is low"), 3000), rig.BusText)
-            Assert.False(f.SerialPort1.IsOpen)
+            Assert.True(f.SerialPort1.IsOpen)
             f.setTH.PerformClick()
             Assert.True(Rig.Until(Function() rig.BusText.Contains("torque mode high"), 3000), rig.BusText)
             JoinGroup(f, "012345")

@@ -33,6 +33,23 @@ Public Class IntermediatePositionTests
     End Sub
 
     <Fact>
+    Public Sub PositionsAbove61439AreStoredWhole()
+        Using rig As New Rig("A9CBED:65000")
+            Dim f = rig.Show()
+            rig.SelectSingle("123456")
+            f.txtIP(0).Text = "62000"
+            f.cmdSetIPs.PerformClick()
+            Assert.True(Rig.Until(Function() rig.BusText.Contains("C32 IP 1 = 62000"), 3000), rig.BusText)
+            f.txtValue(5).Text = "63000"
+            f.cmdMovement(7).PerformClick()
+            MovementTests.Reached(rig, 63000)
+            f.txtIPC.Text = "2"
+            f.cmdIPP.PerformClick()
+            Assert.Equal(NoneBut("62000", "63000"), IPs(f))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SetHereStoresTheMotorsCurrentPosition()
         Using rig As Rig = SingleRig()
             Dim f = rig.Form

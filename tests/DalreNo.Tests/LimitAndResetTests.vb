@@ -82,6 +82,47 @@ Public Class LimitAndResetTests
     End Sub
 
     <Fact>
+    Public Sub CountsAbove61439GoOutWhole()
+        Using rig = SingleRig()
+            Dim f = rig.Form
+            Enter(rig, f.chkLIMITS)
+            ' 65535 - 62000 = DCF has three hex digits: each count must still go out whole.
+            For Each c In {(f.txtPD, f.cmdJD, "C25 JD down 62000"), (f.txtPU, f.cmdJU, "C24 JU up 62000"),
+                           (f.txtPD, f.cmdDMS, "C23 DMS down 62000"), (f.txtPU, f.cmdUMS, "C22 UMS up 62000")}
+                c.Item1.Text = "62000"
+                c.Item2.PerformClick()
+                Assert.True(Rig.Until(Function() rig.BusText.Contains(c.Item3), 3000), c.Item3 & vbLf & rig.BusText)
+            Next
+            Enter(rig, f.chkRESET)
+            f.txtNBL.Text = "62000"
+            f.cmdSDWN.PerformClick()
+            Assert.True(Rig.Until(Function() rig.BusText.Contains("C21 down limit set by count 62000"), 3000), rig.BusText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ModeQueriesThatGetNoAnswerEnableNoAdjustAndReportNoReset()
+        Using rig = SingleRig()
+            Dim f = rig.Form
+            Enter(rig, f.chkRESET)
+            rig.Answer("OK")
+            rig.Click(f.cmdRESET)
+            Enter(rig, f.chkRESET)
+            Assert.Equal(IsReset, f.lblError.Text)
+            ' No motor has this address: the last replies, from the reset motor, must not count.
+            f.txtBOTH.Text = "654321"
+            f.optSingle.PerformClick()
+            f.lblError.Text = ""
+            Enter(rig, f.chkRESET)
+            Assert.Equal("", f.lblError.Text)
+            rig.Answer("OK")
+            Enter(rig, f.chkLIMITS)
+            Assert.Equal(NotAtLimit, rig.Prompts.Last())
+            Assert.False(f.cmdJU.Enabled Or f.cmdJD.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StepAndCountBoxesAnswerValuesOutOfRange()
         Using rig = SingleRig()
             Dim f = rig.Form
