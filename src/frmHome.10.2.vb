@@ -216,7 +216,8 @@ EndEerr:
             End If
         Next
         txtMotorlabel.Text = strID(44)
-        If strID(44) = "" Then
+        ' A blank label comes back as 16 spaces, shown as 16 dots.
+        If strID(44) = New String("."c, 16) Then
             lblEid.Text = "Empty"
         Else
             lblEid.Text = ""

@@ -63,6 +63,7 @@ Partial Friend Class frmHome
 cmdAUTO_Click_Error:
         On Error GoTo 0
         Beep()
+        Me.Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
     End Sub
 
