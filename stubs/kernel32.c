@@ -1,4 +1,4 @@
-/* Stand-in for Windows' kernel32 GetTickCount, which Wait() (frmHOME.7.vb) calls and Mono cannot
+/* Stand-in for Windows' kernel32 GetTickCount, which Wait() (frmHOME.Bus.vb) calls and Mono cannot
    load: built as libkernel32.so beside DalreNo.exe. Milliseconds from a monotonic clock. */
 #include <time.h>
 

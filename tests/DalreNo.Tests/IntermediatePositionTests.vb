@@ -107,7 +107,7 @@ Public Class IntermediatePositionTests
             rig.SelectGroup("012345")
             f.txtEIP.Text = "4"
             f.cmdNIP.PerformClick()
-            ' A movement click enables Set IPs in Group mode (frmSSTC.frm.vb:127).
+            ' A movement click enables Set IPs in Group mode (cmdMovement_Click).
             f.cmdMovement(2).PerformClick()
             f.cmdIPC.PerformClick()
             f.txtIP(9).Text = "900"
@@ -119,7 +119,7 @@ Public Class IntermediatePositionTests
             f.txtDIP.Text = "2"
             rig.Answer("OK")
             f.cmdDIP.PerformClick()
-            ' Group mode disables Set here and its box (frmHOME.6.vb:250, 260); enabled here to
+            ' Group mode disables Set here and its box (optGroup_CheckedChanged); enabled here to
             ' reach the handler's group branch, which sends the empty position as 0.
             f.cmdIPP.Enabled = True
             f.txtIPC.Enabled = True

@@ -1,4 +1,0 @@
-Partial Class frmHome
-    Inherits System.Windows.Forms.Form
-
-End Class
