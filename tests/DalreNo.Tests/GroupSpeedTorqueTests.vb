@@ -1,4 +1,4 @@
-' Group addresses, speeds and torque (issue 8), on the stand-in motor wire A9CBED = printed 123456.
+' Group addresses, speeds and torque, on the stand-in motor wire A9CBED = printed 123456.
 Public Class GroupSpeedTorqueTests
     Private Shared Function Groups(f As DalreNo.frmHOME) As String
         Return String.Join(",", Enumerable.Range(0, 16).Select(Function(i) f.txtGroupAddr(i).Text))

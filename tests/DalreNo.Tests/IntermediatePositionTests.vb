@@ -1,4 +1,4 @@
-' Intermediate positions (issue 7): read all, set typed, set here, set by percent, space evenly,
+' Intermediate positions: read all, set typed, set here, set by percent, space evenly,
 ' delete one, erase all and clear, in Single mode and for a group (stand-in motor: wire A9CBED =
 ' printed 123456, limit 1000).
 Public Class IntermediatePositionTests
