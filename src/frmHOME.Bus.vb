@@ -6,7 +6,7 @@ Imports System.IO.Ports
 Partial Friend Class frmHOME
     Inherits System.Windows.Forms.Form
 
-    Private strThisAddress As String
+    Private strHexDigit As String
 
     ''' <summary>
     ''' Converts the hex string in b(1..Len(cs)) into the two checksum bytes c(1) and c(2). The
@@ -87,13 +87,11 @@ Partial Friend Class frmHOME
     ''' </summary>
     Public Sub Wait()
         Dim delay As Object
-        Dim getit As Object
 
         'Check if specified time has pased yet, wait if not
         delay = GetTickCount + 100 ' 100 = wait time in milliseconds
         Do
-            getit = GetTickCount
-            If getit > delay Then Exit Sub
+            If GetTickCount > delay Then Exit Sub
         Loop
     End Sub
 
@@ -111,19 +109,17 @@ Partial Friend Class frmHOME
     Sub GetGroupAddress()
         lblGA.Text = "" ' no label
 
-        On Error GoTo Err_Renamed
+        On Error GoTo errGetGroupAddress
         ' This replaces the GoTo above. Failures in the loop are skipped, but an entry whose
-        ' reply failed goes to Err_Renamed, so the caller can try again.
+        ' reply failed goes to errGetGroupAddress, so the caller can try again.
         On Error Resume Next
-        Dim intEntry1 As Short 'get current setting for this entry on motor
-        Dim totalEntry As Double
-        Dim cf As Double
-        Dim gc As Double
-        Dim gb As Double
-        Dim ga As Double
+        Dim intCsBase As Short 'get current setting for this entry on motor
+        Dim grpHigh As Double
+        Dim grpMid As Double
+        Dim grpLow As Double
         Dim strGAD(15) As String
         Dim intGL(15) As Short
-        Dim txtReply As String
+        Dim strReply As String
 
         intGL(0) = 255
         intGL(1) = 254
@@ -145,12 +141,12 @@ Partial Friend Class frmHOME
 
         ' 1327 is the sum of the fixed bytes &HBE, &HF3, &HFF, three &H80 and intGL(0)=255.
         ' total adds the remaining bytes.
-        intEntry1 = 1327
+        intCsBase = 1327
 
 
 
         For j = 0 To 15
-            cs = Hex(intEntry1 + total)
+            cs = Hex(intCsBase + total)
             For intCount = 1 To Len(cs)
                 b(intCount) = Mid(cs, intCount, 1)
             Next intCount
@@ -168,7 +164,7 @@ Partial Friend Class frmHOME
             SerialPort1.ReadTimeout = 200
             ' ReadReply waits for all 15 bytes; a late reply is not decoded.
             ReadReply(15)
-            If Err.Number <> 0 Then GoTo Err_Renamed
+            If Err.Number <> 0 Then GoTo errGetGroupAddress
 
 
             ' The port is closed and reopened between entries. It ends each pass open.
@@ -177,51 +173,49 @@ Partial Friend Class frmHOME
 
 
 
-            cf = 0 'lowest
-            totalEntry = 0 ' highest
             ' Bytes 10-12 form a 24-bit group address. For example, &H01 &H02 &H03 gives
             ' "10203", which is padded to "010203".
-            gc = rcvBuf(10)
-            gc = gc * 65536
+            grpHigh = rcvBuf(10)
+            grpHigh = grpHigh * 65536
 
 
-            gb = rcvBuf(11)
-            gb = gb * 256
+            grpMid = rcvBuf(11)
+            grpMid = grpMid * 256
 
-            ga = rcvBuf(12)
+            grpLow = rcvBuf(12)
 
-            txtReply = Hex(gc + gb + ga)
+            strReply = Hex(grpHigh + grpMid + grpLow)
 
-            txtGroupAddr(j).Text = txtReply
+            txtGroupAddr(j).Text = strReply
 
 
-            If Len(txtReply) = 1 Then
-                txtGroupAddr(j).Text = "00000" & txtReply
+            If Len(strReply) = 1 Then
+                txtGroupAddr(j).Text = "00000" & strReply
             End If
-            If Len(txtReply) = 2 Then
-                txtGroupAddr(j).Text = "0000" & txtReply
+            If Len(strReply) = 2 Then
+                txtGroupAddr(j).Text = "0000" & strReply
             End If
-            If Len(txtReply) = 3 Then
-                txtGroupAddr(j).Text = "000" & txtReply
+            If Len(strReply) = 3 Then
+                txtGroupAddr(j).Text = "000" & strReply
             End If
-            If Len(txtReply) = 4 Then
-                txtGroupAddr(j).Text = "00" & txtReply
+            If Len(strReply) = 4 Then
+                txtGroupAddr(j).Text = "00" & strReply
             End If
-            If Len(txtReply) = 5 Then
-                txtGroupAddr(j).Text = "0" & txtReply
+            If Len(strReply) = 5 Then
+                txtGroupAddr(j).Text = "0" & strReply
             End If
 
             strGAD(j) = txtGroupAddr(j).Text
 
             ' intGL(j) falls by one per entry, so the checksum base must fall by one too.
-            intEntry1 = intEntry1 - 1
+            intCsBase = intCsBase - 1
 
             SerialPort1.Open()
         Next j
         intData = 0
         Exit Sub
 
-Err_Renamed:
+errGetGroupAddress:
 
         Beep()
         Beep()
@@ -238,7 +232,7 @@ Err_Renamed:
         lblEid.Text = "" 'clear the eid label
 
         strID(44) = "" 'clear the array element for read back
-        On Error GoTo Err_Renamed
+        On Error GoTo errGetMotorLabel
 
         cs = Hex(1069 + total)
         For intCount = 1 To Len(cs)
@@ -285,7 +279,7 @@ Err_Renamed:
 
         Exit Sub
 
-Err_Renamed:
+errGetMotorLabel:
 
         Beep()
         lblEid.Text = "Error"
@@ -452,24 +446,24 @@ errGetLockStatusST30:
             'START convert
             For intCount = 1 To 4
                 ' ipNAD is padded to four hex digits, so positions above 61439 convert too.
-                strThisAddress = Mid(ipNAD, intCount, 1)
-                If strThisAddress = "F" Then intIPa(intCount) = 15
-                If strThisAddress = "E" Then intIPa(intCount) = 14
-                If strThisAddress = "D" Then intIPa(intCount) = 13
-                If strThisAddress = "C" Then intIPa(intCount) = 12
-                If strThisAddress = "B" Then intIPa(intCount) = 11
-                If strThisAddress = "A" Then intIPa(intCount) = 10
-                If strThisAddress = "9" Then intIPa(intCount) = 9
-                If strThisAddress = "8" Then intIPa(intCount) = 8
-                If strThisAddress = "7" Then intIPa(intCount) = 7
-                If strThisAddress = "6" Then intIPa(intCount) = 6
-                If strThisAddress = "5" Then intIPa(intCount) = 5
-                If strThisAddress = "4" Then intIPa(intCount) = 4
-                If strThisAddress = "3" Then intIPa(intCount) = 3
-                If strThisAddress = "2" Then intIPa(intCount) = 2
-                If strThisAddress = "1" Then intIPa(intCount) = 1
-                If strThisAddress = "0" Then intIPa(intCount) = 0
-                If strThisAddress <> "0" And strThisAddress <> "1" And strThisAddress <> "2" And strThisAddress <> "3" And strThisAddress <> "4" And strThisAddress <> "5" And strThisAddress <> "6" And strThisAddress <> "7" And strThisAddress <> "8" And strThisAddress <> "9" And strThisAddress <> "A" And strThisAddress <> "B" And strThisAddress <> "C" And strThisAddress <> "D" And strThisAddress <> "E" And strThisAddress <> "F" Then
+                strHexDigit = Mid(ipNAD, intCount, 1)
+                If strHexDigit = "F" Then intIPa(intCount) = 15
+                If strHexDigit = "E" Then intIPa(intCount) = 14
+                If strHexDigit = "D" Then intIPa(intCount) = 13
+                If strHexDigit = "C" Then intIPa(intCount) = 12
+                If strHexDigit = "B" Then intIPa(intCount) = 11
+                If strHexDigit = "A" Then intIPa(intCount) = 10
+                If strHexDigit = "9" Then intIPa(intCount) = 9
+                If strHexDigit = "8" Then intIPa(intCount) = 8
+                If strHexDigit = "7" Then intIPa(intCount) = 7
+                If strHexDigit = "6" Then intIPa(intCount) = 6
+                If strHexDigit = "5" Then intIPa(intCount) = 5
+                If strHexDigit = "4" Then intIPa(intCount) = 4
+                If strHexDigit = "3" Then intIPa(intCount) = 3
+                If strHexDigit = "2" Then intIPa(intCount) = 2
+                If strHexDigit = "1" Then intIPa(intCount) = 1
+                If strHexDigit = "0" Then intIPa(intCount) = 0
+                If strHexDigit <> "0" And strHexDigit <> "1" And strHexDigit <> "2" And strHexDigit <> "3" And strHexDigit <> "4" And strHexDigit <> "5" And strHexDigit <> "6" And strHexDigit <> "7" And strHexDigit <> "8" And strHexDigit <> "9" And strHexDigit <> "A" And strHexDigit <> "B" And strHexDigit <> "C" And strHexDigit <> "D" And strHexDigit <> "E" And strHexDigit <> "F" Then
                     lblError.Text = "Invalid Address Entered, must be HEX."
                     txtAddress.Text = ""
                     Exit Sub
@@ -544,24 +538,24 @@ SeriErr:
             Next intCount
         End If
         For intCount = 1 To 6
-            strThisAddress = strAddrSing(intCount)
-            If strThisAddress = "F" Then intMa(intCount) = 15
-            If strThisAddress = "E" Then intMa(intCount) = 14
-            If strThisAddress = "D" Then intMa(intCount) = 13
-            If strThisAddress = "C" Then intMa(intCount) = 12
-            If strThisAddress = "B" Then intMa(intCount) = 11
-            If strThisAddress = "A" Then intMa(intCount) = 10
-            If strThisAddress = "9" Then intMa(intCount) = 9
-            If strThisAddress = "8" Then intMa(intCount) = 8
-            If strThisAddress = "7" Then intMa(intCount) = 7
-            If strThisAddress = "6" Then intMa(intCount) = 6
-            If strThisAddress = "5" Then intMa(intCount) = 5
-            If strThisAddress = "4" Then intMa(intCount) = 4
-            If strThisAddress = "3" Then intMa(intCount) = 3
-            If strThisAddress = "2" Then intMa(intCount) = 2
-            If strThisAddress = "1" Then intMa(intCount) = 1
-            If strThisAddress = "0" Then intMa(intCount) = 0
-            If strThisAddress <> "0" And strThisAddress <> "1" And strThisAddress <> "2" And strThisAddress <> "3" And strThisAddress <> "4" And strThisAddress <> "5" And strThisAddress <> "6" And strThisAddress <> "7" And strThisAddress <> "8" And strThisAddress <> "9" And strThisAddress <> "A" And strThisAddress <> "B" And strThisAddress <> "C" And strThisAddress <> "D" And strThisAddress <> "E" And strThisAddress <> "F" Then
+            strHexDigit = strAddrSing(intCount)
+            If strHexDigit = "F" Then intMa(intCount) = 15
+            If strHexDigit = "E" Then intMa(intCount) = 14
+            If strHexDigit = "D" Then intMa(intCount) = 13
+            If strHexDigit = "C" Then intMa(intCount) = 12
+            If strHexDigit = "B" Then intMa(intCount) = 11
+            If strHexDigit = "A" Then intMa(intCount) = 10
+            If strHexDigit = "9" Then intMa(intCount) = 9
+            If strHexDigit = "8" Then intMa(intCount) = 8
+            If strHexDigit = "7" Then intMa(intCount) = 7
+            If strHexDigit = "6" Then intMa(intCount) = 6
+            If strHexDigit = "5" Then intMa(intCount) = 5
+            If strHexDigit = "4" Then intMa(intCount) = 4
+            If strHexDigit = "3" Then intMa(intCount) = 3
+            If strHexDigit = "2" Then intMa(intCount) = 2
+            If strHexDigit = "1" Then intMa(intCount) = 1
+            If strHexDigit = "0" Then intMa(intCount) = 0
+            If strHexDigit <> "0" And strHexDigit <> "1" And strHexDigit <> "2" And strHexDigit <> "3" And strHexDigit <> "4" And strHexDigit <> "5" And strHexDigit <> "6" And strHexDigit <> "7" And strHexDigit <> "8" And strHexDigit <> "9" And strHexDigit <> "A" And strHexDigit <> "B" And strHexDigit <> "C" And strHexDigit <> "D" And strHexDigit <> "E" And strHexDigit <> "F" Then
                 lblError.Text = "Invalid Address Entered, must be HEX."
                 txtAddress.Text = "ERROR"
                 txtAddress.BackColor = System.Drawing.ColorTranslator.FromOle(RED)

@@ -10,8 +10,6 @@ Partial Friend Class frmHome
     ''' </summary>
     Sub checkSum()
         Dim i As Object
-        Dim intCk1 As Object
-        Dim intCK2 As Object
 
         ' Clear all four digit slots first, so any character outside 0-F counts as zero instead of
         ' keeping a value from an earlier call.
@@ -65,16 +63,12 @@ Partial Friend Class frmHome
         If Len(cs) = 4 Then
             intCK(1) = intCK(1) * 16
             intCK(3) = intCK(3) * 16
-            intCk1 = intCK(1) + intCK(2)
-            intCK2 = intCK(3) + intCK(4)
-            c(1) = intCk1
-            c(2) = intCK2
+            c(1) = intCK(1) + intCK(2)
+            c(2) = intCK(3) + intCK(4)
         Else
             intCK(2) = intCK(2) * 16
-            intCk1 = intCK(1)
-            intCK2 = intCK(2) + intCK(3)
-            c(1) = intCk1
-            c(2) = intCK2
+            c(1) = intCK(1)
+            c(2) = intCK(2) + intCK(3)
         End If
 
     End Sub
@@ -83,12 +77,10 @@ Partial Friend Class frmHome
     ''' or handle input meanwhile.
     ''' </summary>
     Sub Wait()
-        Dim nowTick As Object
         Dim goTick As Object
         goTick = GetTickCount + 100
 InLoop:
-        nowTick = GetTickCount
-        If nowTick <= goTick Then GoTo InLoop
+        If GetTickCount <= goTick Then GoTo InLoop
     End Sub
     ''' <summary>
     ''' Reads an n-byte reply into rcvBuf from index 0. The reply may come in pieces: each Read
@@ -102,16 +94,14 @@ InLoop:
     End Sub
     Sub GetGroupAddress()
         lblGA.Text = ""
-        On Error GoTo EndEerr
+        On Error GoTo errGetGroupAddress
         On Error Resume Next
-        Dim msgLevel As Short
-        Dim iam As Object
-        Dim iap As Object
-        Dim ib0 As Double
-        Dim id0 As Double
-        Dim ic0 As Double
+        Dim intCsBase As Short
+        Dim grpHigh As Double
+        Dim grpMid As Double
+        Dim grpLow As Double
         Dim rspL() As Short
-        Dim GH As String
+        Dim strReply As String
         Dim cc(16) As String
         ReDim rspL(15)
         ' Group slot j is sent as 255 - j, the same complement used to decode reply bytes
@@ -134,9 +124,9 @@ InLoop:
         rspL(15) = 240
         ' 1327 is the byte sum of BE F3 FF 80 80 80 (1072) plus 255, the index byte sent for j =
         ' 0. It falls by one per pass, just as rspL(j) does, so the checksum stays in step.
-        msgLevel = 1327
+        intCsBase = 1327
         For j = 0 To 15
-            cs = Hex(msgLevel + total)
+            cs = Hex(intCsBase + total)
             For intCount = 1 To Len(cs)
                 b(intCount) = Mid(cs, intCount, 1)
             Next
@@ -148,32 +138,30 @@ InLoop:
             Wait()
             SerialPort1.ReadTimeout = 200
             ReadReply(15)
-            If Err.Number <> 0 Then GoTo EndEerr
+            If Err.Number <> 0 Then GoTo errGetGroupAddress
             SerialPort1.Close()
-            iam = 0
-            iap = 0
             ' Reply bytes 10, 11 and 12 form a 24-bit group address. For example, 01 02 03 gives
             ' "10203", which is padded below to "010203".
-            ib0 = rcvBuf(10)
-            ib0 = ib0 * 65536
-            id0 = rcvBuf(11)
-            id0 = id0 * 256
-            ic0 = rcvBuf(12)
-            GH = Hex(ib0 + id0 + ic0)
-            txtGroupAddr(j).Text = GH
-            If Len(GH) = 1 Then txtGroupAddr(j).Text = "00000" & GH
-            If Len(GH) = 2 Then txtGroupAddr(j).Text = "0000" & GH
-            If Len(GH) = 3 Then txtGroupAddr(j).Text = "000" & GH
-            If Len(GH) = 4 Then txtGroupAddr(j).Text = "00" & GH
-            If Len(GH) = 5 Then txtGroupAddr(j).Text = "0" & GH
+            grpHigh = rcvBuf(10)
+            grpHigh = grpHigh * 65536
+            grpMid = rcvBuf(11)
+            grpMid = grpMid * 256
+            grpLow = rcvBuf(12)
+            strReply = Hex(grpHigh + grpMid + grpLow)
+            txtGroupAddr(j).Text = strReply
+            If Len(strReply) = 1 Then txtGroupAddr(j).Text = "00000" & strReply
+            If Len(strReply) = 2 Then txtGroupAddr(j).Text = "0000" & strReply
+            If Len(strReply) = 3 Then txtGroupAddr(j).Text = "000" & strReply
+            If Len(strReply) = 4 Then txtGroupAddr(j).Text = "00" & strReply
+            If Len(strReply) = 5 Then txtGroupAddr(j).Text = "0" & strReply
             strGAD(j) = txtGroupAddr(j).Text
-            msgLevel -= 1
+            intCsBase -= 1
             SerialPort1.Open()
         Next
         intData = 0
         On Error GoTo 0
         Exit Sub
-EndEerr:
+errGetGroupAddress:
         Beep()
         Beep()
         intData += 1
@@ -184,7 +172,7 @@ EndEerr:
     Sub GetMotorLabel()
         lblEid.Text = ""
         strID(44) = ""
-        On Error GoTo EndEerr
+        On Error GoTo errGetMotorLabel
         ' 1069 is the byte sum of BA F4 FF 80 80 80. total is added for the three address bytes
         ' t(1..3).
         cs = Hex(1069 + total)
@@ -225,17 +213,17 @@ EndEerr:
         End If
         On Error GoTo 0
         Exit Sub
-EndEerr:
+errGetMotorLabel:
         Beep()
         lblEid.Text = "Error"
 
         On Error GoTo 0
     End Sub
     Sub GetLockStatus()
-        Dim intLock As String
+        Dim lock As String
         SerialPort1.DiscardInBuffer()
         lblELo.Text = ""
-        On Error GoTo EndEerr
+        On Error GoTo errGetLockStatus
         lblError.Text = ""
         ' 1100 is the byte sum of D9 F4 FF 80 80 80.
         cs = Hex(1100 + total)
@@ -253,25 +241,25 @@ EndEerr:
         ReadReply(15)
         ' Byte 13, complemented, is shown as is. Byte 9, complemented, gives the lock state, and
         ' values other than 0 or 1 leave the label blank.
-        intLock = rcvBuf(13)
-        intLock = 255 - intLock
-        txtLock.Text = intLock
-        intLock = rcvBuf(9)
-        intLock = 255 - intLock
-        If intLock = 0 Then lblELo.Text = "Unlocked"
-        If intLock = 1 Then lblELo.Text = "Locked"
+        lock = rcvBuf(13)
+        lock = 255 - lock
+        txtLock.Text = lock
+        lock = rcvBuf(9)
+        lock = 255 - lock
+        If lock = 0 Then lblELo.Text = "Unlocked"
+        If lock = 1 Then lblELo.Text = "Locked"
         On Error GoTo 0
         Exit Sub
-EndEerr:
+errGetLockStatus:
         lblELo.Text = "Error"
 
         On Error GoTo 0
     End Sub
     Sub GetLockStatusST30()
-        Dim intLock As String
+        Dim lock As String
         SerialPort1.DiscardInBuffer()
         lblELo.Text = ""
-        On Error GoTo EndEerr
+        On Error GoTo errGetLockStatusST30
         lblError.Text = ""
         ' 1063 is the byte sum of B4 F4 FF 80 80 80. This reply is 12 bytes, and any nonzero lock
         ' byte is reported as Locked.
@@ -288,13 +276,13 @@ EndEerr:
         Wait()
         SerialPort1.ReadTimeout = 200
         ReadReply(12)
-        intLock = rcvBuf(9)
-        intLock = 255 - intLock
-        txtLock.Text = intLock
-        If intLock = 0 Then lblELo.Text = "Unlocked" Else lblELo.Text = "Locked"
+        lock = rcvBuf(9)
+        lock = 255 - lock
+        txtLock.Text = lock
+        If lock = 0 Then lblELo.Text = "Unlocked" Else lblELo.Text = "Locked"
         On Error GoTo 0
         Exit Sub
-EndEerr:
+errGetLockStatusST30:
         Beep()
         Beep()
         lblELo.Text = "Error"
@@ -303,7 +291,7 @@ EndEerr:
     End Sub
     Sub SendIPs()
         Dim i As Object
-        On Error GoTo EndEerr
+        On Error GoTo SeriErr
         ' When intFlag is 1, the positions the user typed are kept. Otherwise evenly spaced
         ' positions are filled in: intIpp = 100 with h = 2 gives 100, 200, 300.
         If intFlag = 1 Then
@@ -335,14 +323,14 @@ EndEerr:
         For i = 0 To h
             If txtIP(i).Text = "" Then GoTo Skip
             If txtIP(i).Text = "None" Then GoTo Skip
-            If optGroup.Checked = True Then GoTo jim
+            If optGroup.Checked = True Then GoTo SendPosition
             ' Only a single motor is checked against its pulse count. Group sends skip this check.
             If Val(txtPulseCount(1).Text) < Val(txtIP(i).Text) Then
                 txtIP(i).Text = "Error"
                 lblEIP.Text = "Error"
                 GoTo Skip
             End If
-jim:
+SendPosition:
             ' The position is sent as 65535 minus the value. For example, 1000 gives 64535 =
             ' "FC17", so ipHb = 252 and ipLb = 23. The hex text is padded to four digits, so
             ' 61440 gives 4095 = "0FFF".
@@ -411,7 +399,7 @@ Skip:
         intFlag = 0
         On Error GoTo 0
         Exit Sub
-EndEerr:
+SeriErr:
         Beep()
         Beep()
         lblEIP.Text = "Error!"
@@ -420,10 +408,9 @@ EndEerr:
         On Error GoTo 0
     End Sub
     Sub GetAddress()
-        On Error GoTo EndEerr
+        On Error GoTo NotYetValid
 
         If txtAddress.Text = "ERROR" Then Exit Sub
-        Dim thing As Object
         If intTar = 0 Then
             strManInput = ""
             ' A 5-digit address gets a leading zero. Exactly six hex digits are read after that.
@@ -495,7 +482,7 @@ EndEerr:
         v(3) = intMa(5) * 16
         v(3) = v(3) + intMa(6)
         Totalg = v(1) + v(2) + v(3)
-EndEerr:
+NotYetValid:
         On Error GoTo 0
     End Sub
     Sub GetMotorAddress()
