@@ -14,7 +14,7 @@ Partial Friend Class frmHOME
 		Dim sendTel7() As Byte
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		
-		On Error GoTo cmdRead_Click_Error
+		On Error GoTo cmdST30D_Click_Error
 		Dim i As Short
 		' Every result field shows "***" first, so fields left unfilled when a read fails keep
 		' that mark.
@@ -308,7 +308,7 @@ Partial Friend Class frmHOME
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		Exit Sub
 ' Any failure in the sequence ends here, and the fields not yet read keep "***".
-cmdRead_Click_Error: 
+cmdST30D_Click_Error: 
 		
 		Beep()
 		Beep()
@@ -518,14 +518,14 @@ cmdRead_Click_Error:
 	Private Sub cmdDIP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDIP.Click
 		Dim sendTel() As Byte
 		Dim ip As Double
-		Dim upDown As Short
-		upDown = 0
+		Dim intButton As Short
+		intButton = 0
 		
 		Beep()
-		upDown = MsgBox("Erase IP #" & txtDIP.Text & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Delete IP!")
+		intButton = MsgBox("Erase IP #" & txtDIP.Text & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Delete IP!")
 		
 		' MsgBox returns 2 for Cancel, and nothing is sent in that case.
-		If upDown = 2 Then
+		If intButton = MsgBoxResult.Cancel Then
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			Exit Sub
 		End If
@@ -594,10 +594,7 @@ cmdRead_Click_Error:
 		blnLimits = True
 		X = 0
 		
-		Dim m As Integer
-		Dim l As Integer = 1
 		j = 0
-		m = 0
 		
 		If (t(2) = t(3)) Then
 			t(1) = False
@@ -609,10 +606,10 @@ cmdRead_Click_Error:
 		intData = 0
 		intChange = 0
 		
-		txtValue(1).Text = CStr(10)
-		txtValue(2).Text = CStr(10)
-		txtValue(3).Text = CStr(10)
-		txtValue(4).Text = CStr(10)
+		txtValue(1).Text = "10"
+		txtValue(2).Text = "10"
+		txtValue(3).Text = "10"
+		txtValue(4).Text = "10"
 		
 		strLC = ""
 		strLC2 = ""

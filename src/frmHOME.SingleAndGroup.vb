@@ -281,9 +281,9 @@ Partial Friend Class frmHOME
         lblELo.Text = ""
         If optSingle.Checked = True Then
             txtBOTH.Text = UCase(txtBOTH.Text)
-            ' Any run-time error from here jumps to label 9, which only beeps. The Exit Sub before
+            ' Any run-time error from here jumps to ErrorHandler, which only beeps. The Exit Sub before
             ' the label keeps a normal run from beeping.
-            On Error GoTo 9
+            On Error GoTo ErrorHandler
             '    Check Len of text box, if 5 hex, add a leading zero
             If Len(txtAddress.Text) = 5 Then
                 ' Example: "12345" becomes "012345", so the six-position loops below cover every
@@ -542,7 +542,7 @@ Partial Friend Class frmHOME
             Wait()
             GetPP_ST50()
             Exit Sub
-9:
+ErrorHandler:
             Beep()
         End If
     End Sub
@@ -572,18 +572,18 @@ Partial Friend Class frmHOME
     ''' <summary>
     ''' Reads one address reply per enable, because the timer is switched off at the end whether the
     ''' read worked or not. SerialPort1 must be open; otherwise Read throws and control goes to
-    ''' label 91.
+    ''' EndTick.
     ''' </summary>
     Private Sub tmrAddress_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrAddress.Tick
 
 
         '    Be sure that the Serial port has been set BEFORE running this sub
 
-        On Error GoTo 91
+        On Error GoTo EndTick
         total = 0
         strMotorAddress = "" ' Reset Motor Addr to "" string of data read from motor
         ' ReadReply throws TimeoutException when the 11 bytes are not all in within 200 ms. That
-        ' also ends at label 91 with nothing shown.
+        ' also ends at EndTick with nothing shown.
         SerialPort1.ReadTimeout = 200
         ReadReply(11) ' Read in Slave Addr (Console Addr)
         strInput = "" ' reset read in buffer
@@ -629,7 +629,7 @@ Partial Friend Class frmHOME
         chkRESET.Enabled = True
 
         GetPP_ST50()
-91:
+EndTick:
         ' Reached after a good read as well as after an error. Checking optSingle runs
         ' optSingle_CheckedChanged when it was not already checked, and the timer is disabled only
         ' after that handler returns.

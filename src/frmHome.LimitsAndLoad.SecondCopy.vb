@@ -11,7 +11,7 @@ Partial Friend Class frmHome
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         On Error GoTo error_handler
 
-        Dim L1, L2, L3, L4, L5, L6, L7 As Byte()
+        Dim sendTel, sendTel2, sendTel3, sendTel4, sendTel5, sendTel6, sendTel7 As Byte()
 
         Dim Limitint As Short
 
@@ -37,8 +37,8 @@ Partial Friend Class frmHome
         '*************END****************
         'send limit up
 
-        L1 = New Byte() {&H4FS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L1, 0, 11)
+        sendTel = New Byte() {&H4FS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel, 0, 11)
 
         ' The motor gets time to answer before the 200 ms read. A timeout goes to error_handler
         ' and ends the whole sequence.
@@ -72,8 +72,8 @@ Partial Friend Class frmHome
         Call checkSum()
         '*************END****************
 
-        L2 = New Byte() {&H4ES, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L2, 0, 11)
+        sendTel2 = New Byte() {&H4ES, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel2, 0, 11)
 
         Wait()
         Wait()
@@ -102,8 +102,8 @@ Partial Friend Class frmHome
         Call checkSum()
         '*************END****************
 
-        L3 = New Byte() {&H4DS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L3, 0, 11)
+        sendTel3 = New Byte() {&H4DS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel3, 0, 11)
 
         Wait()
         Wait()
@@ -134,8 +134,8 @@ Partial Friend Class frmHome
         Call checkSum()
         '*************END****************
 
-        L4 = New Byte() {&H4CS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L4, 0, 11)
+        sendTel4 = New Byte() {&H4CS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel4, 0, 11)
 
         Wait()
         Wait()
@@ -164,8 +164,8 @@ Partial Friend Class frmHome
         Call checkSum()
         '*************END****************
 
-        L5 = New Byte() {&H4BS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L5, 0, 11)
+        sendTel5 = New Byte() {&H4BS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel5, 0, 11)
 
         Wait()
         Wait()
@@ -191,8 +191,8 @@ Partial Friend Class frmHome
         Call checkSum()
         '*************END****************
 
-        L6 = New Byte() {&H4AS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L6, 0, 11)
+        sendTel6 = New Byte() {&H4AS, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel6, 0, 11)
 
         Wait()
         Wait()
@@ -217,8 +217,8 @@ Partial Friend Class frmHome
         Call checkSum()
         '*************END****************
 
-        L7 = New Byte() {&H49S, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L7, 0, 11)
+        sendTel7 = New Byte() {&H49S, &HF4S, &HFDS, &H80S, &H80S, &H80S, CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel7, 0, 11)
 
         Wait()
         Wait()
@@ -239,7 +239,7 @@ error_handler:
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
     Private Sub cmdSUP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSUP.Click
-        Dim L12 As Byte()
+        Dim sendTel As Byte()
         ' Group frames put the group address v in the address bytes and FF FF FF in t. Single
         ' frames use 80 80 80 and keep t unchanged.
         If optGroup.Checked = True Then
@@ -266,15 +266,15 @@ error_handler:
         Next intCount
         Call checkSum()
 
-        L12 = New Byte() {&HEES, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFES, &HFES, &HFFS, &HFFS, CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L12, 0, 15)
+        sendTel = New Byte() {&HEES, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFES, &HFES, &HFFS, &HFFS, CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel, 0, 15)
         tmrLIMIT.Enabled = True
     End Sub
     Private Sub cmdUMS_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdUMS.Click
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
-        Dim L14 As Byte()
+        Dim sendTel As Byte()
 
-        Dim byteR As Double
+        Dim ip As Double
         Dim strTEMP As String
 
         If optGroup.Checked = True Then
@@ -289,12 +289,12 @@ error_handler:
             intAM = &H80S
             intAL = &H80S
         End If
-        byteR = Val((txtPU.Text))
+        ip = Val((txtPU.Text))
         ' The position is sent inverted in 16 bits. For example, 100 becomes 65435, which is hex
         ' FF9B.
-        byteR = &HFFFF - byteR
+        ip = &HFFFF - ip
         '*********Convert IP - Start************
-        cs = Microsoft.VisualBasic.Right("000" & Hex((byteR)), 4)
+        cs = Microsoft.VisualBasic.Right("000" & Hex((ip)), 4)
         ' Each of the four hex digits becomes its value. With FF9B, ipHb = FF = 255 and ipLb = 9B
         ' = 155.
         For intCount = 1 To 4
@@ -354,8 +354,8 @@ error_handler:
         Next intCount
         Call checkSum()
         ' The position goes low byte first, ipLb before ipHb.
-        L14 = New Byte() {&HEES, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFBS, &HFES, CByte(ipLb), CByte(ipHb), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L14, 0, 15)
+        sendTel = New Byte() {&HEES, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFBS, &HFES, CByte(ipLb), CByte(ipHb), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel, 0, 15)
         ' The timer allows 10 ms per entered unit plus 2 s, so 100 gives 3000 ms. An empty box
         ' gives 2000 ms.
         tmrLIMIT.Interval = (Val((txtPU.Text)) * 10) + 2000
@@ -363,7 +363,7 @@ error_handler:
     End Sub
 
     Private Sub cmdW_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdW.Click
-        Dim L10 As Byte()
+        Dim sendTel As Byte()
         If optGroup.Checked = True Then
             intAH = v(1)
             intAM = v(2)
@@ -387,8 +387,8 @@ error_handler:
             b(intCount) = Mid(cs, intCount, 1)
         Next intCount
         Call checkSum()
-        L10 = New Byte() {&HFAS, &HF4S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(L10, 0, 11)
+        sendTel = New Byte() {&HFAS, &HF4S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel, 0, 11)
 
         tmrLIMIT.Interval = 3000
 
@@ -400,8 +400,8 @@ error_handler:
     Private Sub cmdDIP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdDIP.Click
         Dim intDelIP As Short
 
-        Dim byteR As Double
-        Dim L6 As Byte()
+        Dim ip As Double
+        Dim sendTel As Byte()
         intDelIP = 0
         Beep()
         intDelIP = CShort(MsgBox("Erase IP #" & txtDIP.Text & "?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Delete IP!"))
@@ -425,11 +425,11 @@ error_handler:
                 intAM = &H80S
                 intAL = &H80S
             End If
-            byteR = Val((txtDIP.Text))
+            ip = Val((txtDIP.Text))
             ' The stored position number is sent inverted in one byte, so only 0 to 255 fit. For
             ' example, 3 becomes 252.
-            byteR = &HFF - byteR
-            ipHb = (byteR)
+            ip = &HFF - ip
+            ipHb = (ip)
             ' 1878 is the byte sum of EA F0 FF 80 80 80 FF FF FF.
             cs = Hex(1878 + ipHb + total)
             If optGroup.Checked = True Then
@@ -440,8 +440,8 @@ error_handler:
                 b(intCount) = Mid(cs, intCount, 1)
             Next intCount
             Call checkSum()
-            L6 = New Byte() {&HEAS, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFFS, CByte(ipHb), &HFFS, &HFFS, CByte(c(1)), CByte(c(2))}
-            SerialPort1.Write(L6, 0, 15)
+            sendTel = New Byte() {&HEAS, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFFS, CByte(ipHb), &HFFS, &HFFS, CByte(c(1)), CByte(c(2))}
+            SerialPort1.Write(sendTel, 0, 15)
             Wait()
             Wait()
 
@@ -456,18 +456,15 @@ error_handler:
         Me.Text = "DalreNo " & My.Application.Info.Version.Major & "." & My.Application.Info.Version.Minor
         blnLimits = True
         X = 0
-        Dim x1 As Integer
-        Dim x2 As Integer = 1
         j = 0
-        x1 = 0
         t(1) = t(2) = t(3) = 0
         intFlag = 0
         intData = 0
         intChange = 0
-        txtValue(1).Text = CStr(10)
-        txtValue(2).Text = CStr(10)
-        txtValue(3).Text = CStr(10)
-        txtValue(4).Text = CStr(10)
+        txtValue(1).Text = "10"
+        txtValue(2).Text = "10"
+        txtValue(3).Text = "10"
+        txtValue(4).Text = "10"
         strLC = ""
         strLC2 = ""
         RED = System.Drawing.ColorTranslator.ToOle(System.Drawing.Color.Red)

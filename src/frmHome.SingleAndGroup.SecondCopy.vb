@@ -507,11 +507,11 @@ ErrorHandler:
     End Function
 
     Private Sub tmrAddress_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrAddress.Tick
-        On Error GoTo aafter
+        On Error GoTo EndTick
         ' total is the sum of the three address bytes, at most 3 * 255 = 765.
         total = 0
         strMotorAddress = ""
-        ' Any failure from here on, including a read timeout, jumps to aafter, so the display and
+        ' Any failure from here on, including a read timeout, jumps to EndTick, so the display and
         ' position read are skipped but the timer still stops.
         SerialPort1.ReadTimeout = 200
         ' rcvBuf must hold at least 11 bytes. Only bytes 3 to 5 are used below, as the three
@@ -544,7 +544,7 @@ ErrorHandler:
         chkRESET.Enabled = True
         Call GetPP_ST50()
 
-aafter:
+EndTick:
         ' This runs on both success and failure, so the timer is one-shot. Checking optSingle
         ' raises optSingle_CheckedChanged if it was not already checked.
         optSingle.Checked = True
