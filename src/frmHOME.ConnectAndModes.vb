@@ -11,7 +11,6 @@ Partial Friend Class frmHOME
 	Private Sub cmdCONNECT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCONNECT.Click
 		
 		Dim intCount As Short
-		Dim b As Boolean = True
 		
 		'bug catch for a blank COM port array
 		On Error GoTo PortError
@@ -43,8 +42,7 @@ Partial Friend Class frmHOME
 				optRun.Enabled = True
 				optRAMP.Enabled = True
 				
-			' b is always True, so this case is the disconnect path.
-			Case b 'connected = true
+			Case True 'connected = true
 				' Disconnecting restores defaults: the loop fields go to 1 and 50, txtValue 1 to 4
 				' to 10, and txtLock to 1.
 				txtLOIP.Text = "1" 'resets default set locals on Loop

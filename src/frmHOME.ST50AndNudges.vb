@@ -87,10 +87,7 @@ Partial Friend Class frmHOME
     End If
   End Sub
   Public Sub GetPP_ST50()
-    On Error GoTo PPERR_Renamed
-    Dim var As Object
-    Dim h As Object
-    Dim l As Object
+    On Error GoTo PPERR
     SerialPort1.DiscardInBuffer()
     lblEPu.Text = ""
     ' Position reads are sent to one address only, so group mode returns before anything is
@@ -138,7 +135,7 @@ Partial Friend Class frmHOME
     Wait()
     Wait()
     Wait()
-    ' A timeout jumps to PPERR_Renamed, which only restores the cursor. Any box not yet written
+    ' A timeout jumps to PPERR, which only restores the cursor. Any box not yet written
     ' keeps its previous text.
     SerialPort1.ReadTimeout = 200
     ReadReply(15)
@@ -192,7 +189,7 @@ Partial Friend Class frmHOME
     If pulseh = 65535 Then
       lblEPu.Text = "No Limits"
     End If
-PPERR_Renamed:
+PPERR:
     Me.Cursor = System.Windows.Forms.Cursors.Default
     On Error GoTo 0
   End Sub
@@ -205,9 +202,6 @@ PPERR_Renamed:
     lblError.Text = ""
     Dim pulseh As Double
     Dim ipL As Double
-    Dim l As Double
-    Dim h As Double
-    Dim k As Double
     Dim px(15) As Short
     px(0) = 254
     px(1) = 253
@@ -225,14 +219,14 @@ PPERR_Renamed:
     px(13) = 241
     px(14) = 240
     px(15) = 239
-    Dim var As Short
+    Dim intCsBase As Short
     ' The checksum base falls by one per position while px(j) falls by one, keeping the checksum
     ' in step with the position byte. Position 0 pairs 1354 with 254, and position 15 pairs 1339
     ' with 239.
-    var = 1354
+    intCsBase = 1354
     For j = 0 To 15
       SerialPort1.Open()
-      cs = Hex(var + total)
+      cs = Hex(intCsBase + total)
       For intCount = 1 To VB.Len(cs)
         b(intCount) = VB.Mid(cs, intCount, 1)
       Next intCount
@@ -269,7 +263,7 @@ PPERR_Renamed:
       Else
         txtIP(CShort(j)).Text = "None"
       End If
-      var = var - 1
+      intCsBase = intCsBase - 1
     Next j
     Me.Cursor = System.Windows.Forms.Cursors.Default
     intData = 0
@@ -307,7 +301,7 @@ IPSERR:
 	End Sub
 
 	Private Sub txtIPI_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtIPI.TextChanged
-    On Error GoTo TIPIERR_Renamed
+    On Error GoTo TIPIERR
     If CDbl(txtIPI.Text) < 1 Or CDbl(txtIPI.Text) > 16 Then
       Beep()
       ' Writing "**" re-enters this handler. CDbl then fails on it, so the box ends up showing
@@ -315,13 +309,13 @@ IPSERR:
       txtIPI.Text = "**"
     End If
     Exit Sub
-TIPIERR_Renamed:
+TIPIERR:
     Beep()
     txtIPI.Text = "1"
 	End Sub
 
 	Private Sub txtIPP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtIPP.TextChanged
-    On Error GoTo TIPPERR_Renamed
+    On Error GoTo TIPPERR
     ' Only the upper bound is checked, so negative numbers pass.
     If CDbl(txtIPP.Text) > 100 Then
       Beep()
@@ -330,13 +324,13 @@ TIPIERR_Renamed:
       txtIPP.Text = "**"
     End If
     Exit Sub
-TIPPERR_Renamed:
+TIPPERR:
     Beep()
     txtIPP.Text = "**"
 	End Sub
 
 	Private Sub cmdNLD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLD.Click
-		Dim i As String
+		Dim strDigit As String
     Dim NLS As Double
     Dim NLF As Double
     ' In group mode the address comes from v() and t() is set to 255 in all three bytes. Single
@@ -363,8 +357,8 @@ TIPPERR_Renamed:
     'usage: Hex(Expression)
 
     For intCount = 1 To 2
-      i = VB.Mid(cs, intCount, 1)
-      Select Case i
+      strDigit = VB.Mid(cs, intCount, 1)
+      Select Case strDigit
         Case "F"
           intIPa(intCount) = 15
         Case "E"
@@ -440,7 +434,7 @@ TIPPERR_Renamed:
 	End Sub
 
   Private Sub cmdNLU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLU.Click
-    Dim i As String
+    Dim strDigit As String
     Dim NLS As Double
     Dim NLF As Double
     If optGroup.Checked Then
@@ -462,8 +456,8 @@ TIPPERR_Renamed:
     'usage: Hex(Expression)
 
     For intCount = 1 To 2
-      i = VB.Mid(cs, intCount, 1)
-      Select Case i
+      strDigit = VB.Mid(cs, intCount, 1)
+      Select Case strDigit
         Case "F"
           intIPa(intCount) = 15
         Case "E"

@@ -7,7 +7,6 @@ Partial Friend Class frmHOME
 	Public Sub GetAddressSingle()
 		
 		Dim strT As String
-		Dim colButColor As System.Drawing.Color
 		' The "ERROR" marker set below is not parsed as an address.
 		If txtAddress.Text = "ERROR" Then GoTo JUMPOUT
         
@@ -117,7 +116,7 @@ JUMPOUT:
 					aa(intCount) = Hex(CInt(aa(intCount)))
 					If Len(aa(intCount)) = 1 Then aa(intCount) = "0" & aa(intCount)
 				Else
-					GoTo 5
+					GoTo EndOfList
 				End If
 			Next intCount
 			txtAUTO.Text = txtAUTO.Text & aa(3) & aa(2) & aa(1) & vbTab
@@ -128,7 +127,7 @@ JUMPOUT:
 				intColumn = 1
 			End If
 		Next intCount2
-5: 
+EndOfList:
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		tmrAuto.Enabled = False
 		Exit Sub
@@ -142,7 +141,6 @@ tmrAutoTimeout:
 	End Sub
 	
 	Private Sub tmrIR_Timer()
-		Dim objDone As Object = "done"
 		Dim objTimer As Object
 		objTimer.Enabled = False
 	End Sub
@@ -159,7 +157,7 @@ tmrAutoTimeout:
 	End Sub
 	Private Sub tmrReadPos_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrReadPos.Tick
         ' A non-numeric pulse count lands here and stops polling.
-        On Error GoTo weirderror
+        On Error GoTo ReadPosError
         If optGroup.Checked = True Then
             tmrReadPos.Enabled = False
             Exit Sub
@@ -196,7 +194,7 @@ tmrAutoTimeout:
 		temp = CInt(txtPulseCount(0).Text)
         On Error GoTo 0
         Exit Sub
-weirderror:
+ReadPosError:
         Beep()
         tmrReadPos.Enabled = False
         lblEPu.Text = "Error"
@@ -292,21 +290,18 @@ JUMPOUT:
 	
 	
 	
-	Public Sub HOME(ByRef OO As String)
-		' The torque (temperature) and speed-timing frames, which the names stand for here.
-		Dim frmTemps As Object = fmTORQUE
-		Dim timerF As Object = frmILT
-		' Option Strict Off converts OO to Boolean, so it must read "True" or "False".
-		fraAddressing.Visible = OO
-		frmLabel.Visible = OO
-		fraMovement.Visible = OO
-		frmIPs.Visible = OO
-		frmGroupAddr.Visible = OO
-		frmTemps.Visible = OO
-		timerF.Visible = OO
-		frmLock.Visible = OO
+	Public Sub HOME(ByRef strVisible As String)
+		' Option Strict Off converts strVisible to Boolean, so it must read "True" or "False".
+		fraAddressing.Visible = strVisible
+		frmLabel.Visible = strVisible
+		fraMovement.Visible = strVisible
+		frmIPs.Visible = strVisible
+		frmGroupAddr.Visible = strVisible
+		fmTORQUE.Visible = strVisible
+		frmILT.Visible = strVisible
+		frmLock.Visible = strVisible
 		frmLP.Visible = False
-		frmPulseCount.Visible = OO
+		frmPulseCount.Visible = strVisible
 	End Sub
 	
 	Public Sub setGAs()
@@ -314,7 +309,7 @@ JUMPOUT:
 		Dim intCount2 As Short
 		Dim Tbuff() As Byte
 		
-		On Error GoTo ERR_Renamed
+		On Error GoTo ERROR_GA_SET
 		
 		
 		lblGA.Text = ""
@@ -360,7 +355,7 @@ JUMPOUT:
 		    For intCount2 = 0 To 15
             ' Five-digit entries get a leading zero. Shorter entries stop the whole send, and that
             ' box is marked "Error".
-            If Len(txtGroupAddr(intCount2).Text) < 5 Then GoTo ERR_Renamed
+            If Len(txtGroupAddr(intCount2).Text) < 5 Then GoTo ERROR_GA_SET
             If Len(txtGroupAddr(intCount2).Text) = 5 Then
                 txtGroupAddr(intCount2).Text = "0" & txtGroupAddr(intCount2).Text
             End If
@@ -402,7 +397,7 @@ JUMPOUT:
 						intG(intCount) = 15
 					Case Else
 						txtGroupAddr(intCount2).Text = "Error!"
-						GoTo ERR_Renamed
+						GoTo ERROR_GA_SET
 				End Select
 			Next intCount
 			' Example: "012345" gives igh = 1, igm = 35, igl = 69.
@@ -422,14 +417,14 @@ JUMPOUT:
 			checkSum()
 			If optGroup.Checked = True Then
 				' In group mode, "FFFFFF" slots are not sent, but csga is still decremented.
-				If txtGroupAddr(intCount2).Text = "FFFFFF" Then GoTo done
+				If txtGroupAddr(intCount2).Text = "FFFFFF" Then GoTo skipSetGA
 			End If
 			
 			Tbuff = New Byte() {174, 240, 255, CType(intAH, Byte), CType(intAM, Byte), CType(intAL, Byte), CType(t(1), Byte), CType(t(2), Byte), CType(t(3), Byte), CType(ga(intCount2), Byte), CType(igh, Byte), CType(igm, Byte), CType(igl, Byte), CType(c(1), Byte), CType(c(2), Byte)}
 			SerialPort1.Write(Tbuff, 0, 15)
 			Wait()
 			Wait()
-done: 
+skipSetGA: 
 			csga = csga - 1
 		Next intCount2
 		
@@ -437,7 +432,7 @@ done:
 		On Error GoTo 0
 		Exit Sub
 		
-ERR_Renamed: 
+ERROR_GA_SET: 
 		Beep()
 		Beep()
 		lblGA.Text = "Data!"
@@ -471,7 +466,7 @@ ERR_Renamed:
 					txtMotorlabel.Text = txtMotorlabel.Text & " "
 				Next intCount
 				' The 9-byte header is followed by 16 label bytes and then 2 checksum bytes.
-				Obuff = New Byte() {170, 228, 255, CType(128, Byte), CType(128, Byte), CType(128, Byte), CType(t(1), Byte), CType(t(2), Byte), CType(t(3), Byte)}
+				Obuff = New Byte() {170, 228, 255, 128, 128, 128, CType(t(1), Byte), CType(t(2), Byte), CType(t(3), Byte)}
 				SerialPort1.Write(Obuff, 0, 9)
 				For intCount = 1 To 16
 					strID(intCount) = Mid(txtMotorlabel.Text, intCount, 1)
@@ -551,7 +546,7 @@ nbl_error:
 	
 	Private Sub txtPD_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPD.TextChanged
 		lblError.Text = ""
-		On Error GoTo Err_Renamed
+		On Error GoTo ERROR_PD
 		' CDbl fails on empty or non-numeric text, and that failure is reported as "Must enter a
 		' number".
 		If CDbl(txtPD.Text) < 1 Then
@@ -564,14 +559,14 @@ nbl_error:
 			Exit Sub
 		End If
 		Exit Sub
-Err_Renamed: 
+ERROR_PD: 
 		Beep()
 		lblError.Text = "Must enter a number"
 	End Sub
 	
 	Private Sub txtPU_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPU.TextChanged
 		lblError.Text = ""
-		On Error GoTo Err_Renamed
+		On Error GoTo ERROR_PU
 		If CDbl(txtPU.Text) < 1 Then
 			Beep()
 			lblError.Text = "Enter a number greater than 0"
@@ -582,13 +577,12 @@ Err_Renamed:
 			Exit Sub
 		End If
 		Exit Sub
-Err_Renamed: 
+ERROR_PU: 
 		Beep()
 		lblError.Text = "Must enter a number"
 	End Sub
 	
 	Private Sub txtPulseCount_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPulseCount.TextChanged
-		Dim Index As Short = txtPulseCount.GetIndex(eventSender)
 		Dim intCounter As Object
         ' Returns group slots 7 to 15 to six-character entry after diagnostic mode.
         For intCounter = 7 To 15

@@ -5,11 +5,10 @@ Imports Microsoft.VisualBasic.Compatibility
 Partial Friend Class frmHome
     Inherits System.Windows.Forms.Form
     Private Sub cmdCONNECT_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCONNECT.Click
-        Dim strDummy As Integer
-        Dim Msg As Boolean = True
-        ' If Open fails, L0 shows NO PORT and blnConnected stays False, so every control is left
+        Dim intIdx As Integer
+        ' If Open fails, PortError shows NO PORT and blnConnected stays False, so every control is left
         ' as it was.
-        On Error GoTo L0
+        On Error GoTo PortError
         Select Case blnConnected
             Case False
                 'OPEN COM PORT
@@ -31,17 +30,16 @@ Partial Friend Class frmHome
                 cmdAUTO.Enabled = True
                 optRun.Enabled = True
                 optRAMP.Enabled = True
-            ' Msg is always True, so this case runs when already connected.
-            Case Msg
+            Case True
                 lblELo.Text = ""
                 SerialPort1.Close() 'CONNECTION NOW OPEN THEREFORE CLOSE
                 cmdAUTO.Enabled = False
-                For strDummy = 7 To 15 'INCASE Group was closed while a group was active , new motor was selected
-                    txtGroupAddr.Item(strDummy).Text = ""
-                    txtGroupAddr.Item(strDummy).MaxLength = 6
-                    txtGroupAddr.Item(strDummy).Width = VB6.TwipsToPixelsX(815)
-                    txtGroupAddr.Item(strDummy).Left = VB6.TwipsToPixelsX(360)
-                Next strDummy
+                For intIdx = 7 To 15 'INCASE Group was closed while a group was active , new motor was selected
+                    txtGroupAddr.Item(intIdx).Text = ""
+                    txtGroupAddr.Item(intIdx).MaxLength = 6
+                    txtGroupAddr.Item(intIdx).Width = VB6.TwipsToPixelsX(815)
+                    txtGroupAddr.Item(intIdx).Left = VB6.TwipsToPixelsX(360)
+                Next intIdx
                 l1.Visible = False
                 l2.Visible = False
                 l3.Visible = False
@@ -125,9 +123,9 @@ Partial Friend Class frmHome
                 txtPD.Enabled = False
                 chkLIMITS.Enabled = False
                 chkRESET.Enabled = False
-                For strDummy = 1 To 7
-                    txtValue.Item(strDummy).Text = ""
-                Next strDummy
+                For intIdx = 1 To 7
+                    txtValue.Item(intIdx).Text = ""
+                Next intIdx
                 ' After clearing, txtValue 1 to 4 go back to 10 and txtLock to 1, so the next
                 ' connection starts from these values.
                 txtValue.Item(1).Text = 10
@@ -146,7 +144,7 @@ Partial Friend Class frmHome
                 SerialPort1.Close()
         End Select
         Exit Sub
-L0:
+PortError:
         Beep()
         lblCD.Text = "NO PORT"
     End Sub
@@ -156,7 +154,7 @@ L0:
     ''' and group options, and an empty box re-enables cmdGetAddress while connected.
     ''' </summary>
     Private Sub txtBOTH_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtBOTH.TextChanged
-        Dim temp As Short
+        Dim intCharCode As Short
 
         ' Cleared while disconnecting, the box leaves Get Address disabled.
         If Len(txtBOTH.Text) = 0 And blnConnected Then cmdGetAddress.Enabled = True
@@ -193,38 +191,38 @@ L0:
                 ' Each hex digit is replaced by 15 minus its value. For example, "123456" becomes
                 ' bytes 56 34 12 and then "A9CBED".
                 For intCount = 6 To 1 Step -1
-                    temp = tt(intCount)
-                    If temp = &H30 Then
+                    intCharCode = tt(intCount)
+                    If intCharCode = &H30 Then
                         strManInput = strManInput & "F"
-                    ElseIf temp = &H31 Then
+                    ElseIf intCharCode = &H31 Then
                         strManInput = strManInput & "E"
-                    ElseIf temp = &H32 Then
+                    ElseIf intCharCode = &H32 Then
                         strManInput = strManInput & "D"
-                    ElseIf temp = &H33 Then
+                    ElseIf intCharCode = &H33 Then
                         strManInput = strManInput & "C"
-                    ElseIf temp = &H34 Then
+                    ElseIf intCharCode = &H34 Then
                         strManInput = strManInput & "B"
-                    ElseIf temp = &H35 Then
+                    ElseIf intCharCode = &H35 Then
                         strManInput = strManInput & "A"
-                    ElseIf temp = &H36 Then
+                    ElseIf intCharCode = &H36 Then
                         strManInput = strManInput & "9"
-                    ElseIf temp = &H37 Then
+                    ElseIf intCharCode = &H37 Then
                         strManInput = strManInput & "8"
-                    ElseIf temp = &H38 Then
+                    ElseIf intCharCode = &H38 Then
                         strManInput = strManInput & "7"
-                    ElseIf temp = &H39 Then
+                    ElseIf intCharCode = &H39 Then
                         strManInput = strManInput & "6"
-                    ElseIf temp = &H41 Or temp = &H61 Then
+                    ElseIf intCharCode = &H41 Or intCharCode = &H61 Then
                         strManInput = strManInput & "5"
-                    ElseIf temp = &H42 Or temp = &H62 Then
+                    ElseIf intCharCode = &H42 Or intCharCode = &H62 Then
                         strManInput = strManInput & "4"
-                    ElseIf temp = &H43 Or temp = &H63 Then
+                    ElseIf intCharCode = &H43 Or intCharCode = &H63 Then
                         strManInput = strManInput & "3"
-                    ElseIf temp = &H44 Or temp = &H64 Then
+                    ElseIf intCharCode = &H44 Or intCharCode = &H64 Then
                         strManInput = strManInput & "2"
-                    ElseIf temp = &H45 Or temp = &H65 Then
+                    ElseIf intCharCode = &H45 Or intCharCode = &H65 Then
                         strManInput = strManInput & "1"
-                    ElseIf temp = &H46 Or temp = &H66 Then
+                    ElseIf intCharCode = &H46 Or intCharCode = &H66 Then
                         strManInput = strManInput & "0"
                     Else
                         txtST30Addr.Text = "ERROR!"
@@ -360,8 +358,8 @@ L0:
         Wait()
         Wait()
         Wait()
-        ' MsgBox returns 2 for Cancel, and the cursor is restored before leaving.
-        If rv = 2 Then Me.Cursor = Cursors.Default : Exit Sub
+        ' On Cancel the cursor is restored before leaving.
+        If rv = MsgBoxResult.Cancel Then Me.Cursor = Cursors.Default : Exit Sub
         Me.Cursor = Cursors.WaitCursor
         If optGroup.Checked = True Then
             intAH = v(1)
@@ -416,7 +414,7 @@ L0:
         rv = 0
         Beep()
         rv = MsgBox("*** CAUTION ***, YOU ARE ABOUT TO ENABLE LIMIT ADJUST MODE, CONTINUE?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question)
-        If rv = 2 Then
+        If rv = MsgBoxResult.Cancel Then
             cmdRESET.Enabled = False
             cmdRR.Enabled = False
             cmdSR.Enabled = False
@@ -524,7 +522,7 @@ L0:
         rv = 0
         Beep()
         rv = MsgBox("*** CAUTION ***, YOU ARE ABOUT TO ENABLE RESET MOTOR MODE, CONTINUE?", MsgBoxStyle.OkCancel Or MsgBoxStyle.Question)
-        If rv = 2 Then
+        If rv = MsgBoxResult.Cancel Then
             cmdRESET.Enabled = False
             cmdRR.Enabled = False
             cmdSR.Enabled = False
@@ -602,33 +600,33 @@ L0:
     End Sub
 
     Private Sub txtP_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtP.TextChanged
-        On Error GoTo L0
-        ' The text is compared as a number. A non-number or an empty box raises an error, and L0
+        On Error GoTo Handler
+        ' The text is compared as a number. A non-number or an empty box raises an error, and Handler
         ' puts "1". An out-of-range value becomes "**", which fires this handler again, fails to
         ' convert, and so also ends as "1".
         If txtP.Text < 1 Or txtP.Text > 16 Then Beep() : txtP.Text = "**"
         Exit Sub
-L0:
+Handler:
         Beep()
         txtP.Text = "1"
     End Sub
 
     Private Sub txtIPC_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtIPC.TextChanged
-        On Error GoTo L0
+        On Error GoTo Handler
         ' Same rule as txtP: text that is out of range or not a number ends as "1".
         If txtIPC.Text < 1 Or txtIPC.Text > 16 Then Beep() : txtIPC.Text = "**"
         Exit Sub
-L0:
+Handler:
         Beep()
         txtIPC.Text = "1"
     End Sub
 
     Private Sub txtEIP_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtEIP.TextChanged
-        On Error GoTo L0
+        On Error GoTo Handler
         ' Same rule as txtP: text that is out of range or not a number ends as "1".
         If txtEIP.Text < 1 Or txtEIP.Text > 16 Then Beep() : txtEIP.Text = "**"
         Exit Sub
-L0:
+Handler:
         Beep()
         txtEIP.Text = "1"
     End Sub

@@ -70,7 +70,7 @@ Partial Friend Class frmHome
     Public Sub GetPP_ST50()
         ' Any serial error, including a read timeout, skips the remaining requests and only
         ' restores the cursor.
-        On Error GoTo abc
+        On Error GoTo PPERR
 
         SerialPort1.DiscardInBuffer()
         lblEPu.Text = ""
@@ -96,7 +96,7 @@ Partial Friend Class frmHome
         ' The reply holds a 16-bit value stored inverted: value = 65535 - (high*256 + low). For
         ' example, high FF and low 10 give 239, and both bytes 00 give 65535.
         limith = rcvBuf(12) : limith = limith * 256 : limith = 65535 - limith - limitl
-        txtPulseCount(CShort(1)).Text = limith
+        txtPulseCount(1).Text = limith
 
         cs = Hex(&H466 + total) : For intCount = 1 To Len(cs) : b(intCount) = Mid(cs, intCount, 1) : Next intCount : checkSum()
         SerialPort1.Write(New Byte() {&HF3, &HF4, &HFF, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}, 0, 11)
@@ -107,13 +107,13 @@ Partial Friend Class frmHome
         ' This reply puts the value two bytes earlier than the limit reply above.
         pulsel = rcvBuf(9)
         pulseh = rcvBuf(10) : pulseh = pulseh * 256 : pulseh = 65535 - pulseh - pulsel
-        txtPulseCount(CShort(0)).Text = pulseh
+        txtPulseCount(0).Text = pulseh
         ' Only the second reading is tested, and 65535 means both bytes came back as zero.
         If pulseh = 65535 Then
             lblEPu.Text = "No Limits"
         End If
 
-abc:    Cursor = System.Windows.Forms.Cursors.Default
+PPERR:    Cursor = System.Windows.Forms.Cursors.Default
         On Error GoTo 0
     End Sub
 
@@ -124,16 +124,16 @@ abc:    Cursor = System.Windows.Forms.Cursors.Default
         On Error Resume Next
 
         lblError.Text = ""
-        Dim arrPos() As Short, tests As Short, ipLow, ipValue As Double
-        ' One position byte per intermediate slot. Each is one below the last, and tests drops by
+        Dim arrPos() As Short, intCsBase As Short, ipLow, ipValue As Double
+        ' One position byte per intermediate slot. Each is one below the last, and intCsBase drops by
         ' one on each pass, so the checksum base follows the position byte.
         arrPos = New Short(15) {&HFE, &HFD, &HFC, &HFB, &HFA, &HF9, &HF8, &HF7, &HF6, &HF5, &HF4, &HF3, &HF2, &HF1, &HF0, &HEF}
-        tests = &H54A
+        intCsBase = &H54A
         For j = 0 To 15
             ' Open throws when the port is already open, and Resume Next carries on past it.
             SerialPort1.Open()
 
-            cs = Hex(tests + total) : For intCount = 1 To Len(cs) : b(intCount) = Mid(cs, intCount, 1) : Next intCount : checkSum()
+            cs = Hex(intCsBase + total) : For intCount = 1 To Len(cs) : b(intCount) = Mid(cs, intCount, 1) : Next intCount : checkSum()
             SerialPort1.Write(New Byte() {&HDA, &HF3, &HFF, &H80, &H80, &H80, t(1), t(2), t(3), arrPos(j), c(1), c(2)}, 0, 12)
             Wait() : Wait()
             SerialPort1.ReadTimeout = 200
@@ -148,7 +148,7 @@ abc:    Cursor = System.Windows.Forms.Cursors.Default
             Else
                 txtIP(CShort(j)).Text = "None"
             End If
-            tests = tests - 1
+            intCsBase = intCsBase - 1
         Next j
 
 
@@ -192,27 +192,27 @@ IPSERR:
     End Sub
 
     Private Sub txtIPI_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtIPI.TextChanged
-        On Error GoTo er1
+        On Error GoTo TIPIERR
         ' Setting "**" raises this handler again, and the failed CDbl then leaves "1". Any
         ' out-of-range or non-numeric entry therefore ends as "1".
         If CDbl(txtIPI.Text) < 1 Or CDbl(txtIPI.Text) > 16 Then : Beep() : txtIPI.Text = "**"
         End If
         Exit Sub
-er1:    Beep() : txtIPI.Text = "1" : Exit Sub
+TIPIERR:    Beep() : txtIPI.Text = "1" : Exit Sub
     End Sub
 
     Private Sub txtIPP_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtIPP.TextChanged
-        On Error GoTo er1
+        On Error GoTo TIPPERR
         ' "**" fails CDbl on re-entry and is set again unchanged, so the field stays "**".
         If CDbl(txtIPP.Text) > 100 Then : Beep() : txtIPP.Text = "**"
         End If
         Exit Sub
-er1:    Beep() : txtIPP.Text = "**" : Exit Sub
+TIPPERR:    Beep() : txtIPP.Text = "**" : Exit Sub
     End Sub
 
     Private Sub cmdNLD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLD.Click
         Dim cn As Double
-        Dim msg As String
+        Dim strDigit As String
         If optGroup.Checked = True Then
             ' In group mode the group bytes come from v() and all three address bytes are sent as
             ' FF. In single mode the group bytes are sent as 80.
@@ -227,8 +227,8 @@ er1:    Beep() : txtIPP.Text = "**" : Exit Sub
         ' below turns that back into 9*16+11 = 155.
         cn = 255 - cn : cs = Hex(cn).PadLeft(2, "0"c)
         For intCount = 1 To 2
-            msg = Mid(cs, intCount, 1)
-            Select Case msg
+            strDigit = Mid(cs, intCount, 1)
+            Select Case strDigit
                 Case Is = "F" : intIPa(intCount) = 15
                 Case Is = "E" : intIPa(intCount) = 14
                 Case Is = "D" : intIPa(intCount) = 13
@@ -265,7 +265,7 @@ er1:    Beep() : txtIPP.Text = "**" : Exit Sub
 
     Private Sub cmdNLU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLU.Click
         Dim cn As Double
-        Dim msg As String
+        Dim strDigit As String
         If optGroup.Checked = True Then
             intAH = v(1) : intAM = v(2) : intAL = v(3)
             t(1) = &HFF : t(2) = &HFF : t(3) = &HFF
@@ -275,8 +275,8 @@ er1:    Beep() : txtIPP.Text = "**" : Exit Sub
         cn = Val(txtNLS.Text)
         cn = 255 - cn : cs = Hex(cn).PadLeft(2, "0"c)
         For intCount = 1 To 2
-            msg = Mid(cs, intCount, 1)
-            Select Case msg
+            strDigit = Mid(cs, intCount, 1)
+            Select Case strDigit
                 Case Is = "F" : intIPa(intCount) = 15
                 Case Is = "E" : intIPa(intCount) = 14
                 Case Is = "D" : intIPa(intCount) = 13
@@ -309,14 +309,14 @@ er1:    Beep() : txtIPP.Text = "**" : Exit Sub
     End Sub
 
     Private Sub txtNLS_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtNLS.TextChanged
-        On Error GoTo er1
+        On Error GoTo NLS_ERR
         If CDbl(txtNLS.Text) < 10 Then lblError.Text = "Enter a number 10 or greater" : Exit Sub
         ' With Option Strict Off, the text is converted and compared as a number.
         If txtNLS.Text > 255 Then lblError.Text = "Enter a number less than 255" : Exit Sub
         lblError.Text = ""
         Exit Sub
 ' Empty text is left alone so the field can be cleared while typing.
-er1:    If txtNLS.Text = "" Then Exit Sub
+NLS_ERR:    If txtNLS.Text = "" Then Exit Sub
         If txtNLS.Text = "0" Then Exit Sub
         If txtNLS.Text = "1" Then Exit Sub
         Beep()

@@ -72,9 +72,9 @@ Partial Friend Class frmHome
     End Sub
     Private Sub tmrAuto_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrAuto.Tick
         On Error GoTo tmrAutoTimeout
-        Dim Y As Short
+        Dim intColumn As Short
         Dim u As Short
-        Y = 1
+        intColumn = 1
         txtAUTO.Visible = True
         txtAUTO.Text = "Motor Addresses" & vbNewLine
         ' The read timeout allows 25 ms for each piece of the replies. A timeout before any reply
@@ -117,11 +117,11 @@ Partial Friend Class frmHome
             Loop
             ' Bytes 5, 4, 3 of the record are shown in that order.
             txtAUTO.Text = txtAUTO.Text & aa(3) & aa(2) & aa(1) & vbTab
-            Y = Y + 1
+            intColumn = intColumn + 1
             ' Five addresses are written on each line.
-            If Y = 6 Then
+            If intColumn = 6 Then
                 txtAUTO.Text = txtAUTO.Text & vbNewLine
-                Y = 1
+                intColumn = 1
             End If
         Next
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -136,7 +136,6 @@ tmrAutoTimeout:
         On Error GoTo 0
     End Sub
     Private Sub tmrIR_Timer()
-        Dim status As Object = "done"
         Dim objTimer As Object
         objTimer.Enabled = False
     End Sub
@@ -154,7 +153,7 @@ tmrAutoTimeout:
     End Sub
     Private Sub tmrReadPos_Tick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles tmrReadPos.Tick
         'This timer reads the position of the selected motor until the motor reaches its stop
-        On Error GoTo readPosition
+        On Error GoTo ReadPosError
         If optGroup.Checked = True Then
             tmrReadPos.Enabled = False
             Exit Sub
@@ -185,7 +184,7 @@ tmrAutoTimeout:
             On Error GoTo 0
         End If
         Exit Sub
-readPosition:
+ReadPosError:
         Beep()
         tmrReadPos.Enabled = False
         lblEPu.Text = "Error"
@@ -247,19 +246,16 @@ readPosition:
     ''' OO is converted from text to Boolean, so it must read "True" or "False". Any other text
     ''' fails at run time.
     ''' </summary>
-    Sub HOME(ByRef OO As String)
-        fraAddressing.Visible = OO
-        frmLabel.Visible = OO
-        fraMovement.Visible = OO
-        frmIPs.Visible = OO
-        frmGroupAddr.Visible = OO
-        ' The torque (temperature) and speed-timing frames, which the names stand for here.
-        Dim objFrameA As Object = fmTORQUE
-        Dim objFrameB As Object = frmILT
-        objFrameA.Visible = OO
-        objFrameB.Visible = OO
-        frmLock.Visible = OO
-        frmPulseCount.Visible = OO
+    Sub HOME(ByRef strVisible As String)
+        fraAddressing.Visible = strVisible
+        frmLabel.Visible = strVisible
+        fraMovement.Visible = strVisible
+        frmIPs.Visible = strVisible
+        frmGroupAddr.Visible = strVisible
+        fmTORQUE.Visible = strVisible
+        frmILT.Visible = strVisible
+        frmLock.Visible = strVisible
+        frmPulseCount.Visible = strVisible
     End Sub
     Sub setGAs()
         On Error GoTo ERROR_GA_SET
@@ -465,14 +461,14 @@ setIDErr:
         Me.Cursor = System.Windows.Forms.Cursors.Default
     End Sub
     Private Sub txtMotorlabel_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMotorlabel.TextChanged
-        Dim HU As Short
+        Dim intCounter As Short
         ' Typing DIAG or TORQUE, in any case, reveals hidden controls.
         If UCase(txtMotorlabel.Text) = "DIAG" Then
             cmdLSU.Visible = True
             cmdST30D.Visible = True
             cmdST50.Visible = True
-            For HU = 7 To 15
-                txtGroupAddr(HU).Text = "***"
+            For intCounter = 7 To 15
+                txtGroupAddr(intCounter).Text = "***"
             Next
             l1.Visible = True
             l2.Visible = True
@@ -555,7 +551,6 @@ ERROR_PU:
     ''' </summary>
     Private Sub txtPulseCount_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPulseCount.TextChanged
         Dim intIdx As Object
-        Dim Index As Short = txtPulseCount.GetIndex(eventSender)
         For intIdx = 7 To 15
             txtGroupAddr(intIdx).MaxLength = 6
             txtGroupAddr(intIdx).Width = VB6.TwipsToPixelsX(815)
