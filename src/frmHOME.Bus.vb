@@ -394,8 +394,8 @@ errGetLockStatusST30:
             txtIP(intNAD).Text = ""
         Next intNAD
         ' Positions are evenly spaced multiples of intIpp. For example, intIpp=100 and
-        ' h=2 give 100, 200 and 300.
-        For intNAD = 0 To h          'set them to valid quantities
+        ' intLastIP=2 give 100, 200 and 300.
+        For intNAD = 0 To intLastIP          'set them to valid quantities
             txtIP(intNAD).Text = intIpp + (intNAD * intIpp)
         Next intNAD
         End If
@@ -422,7 +422,7 @@ errGetLockStatusST30:
         End If
 
 
-        For intNAD = 0 To h
+        For intNAD = 0 To intLastIP
             If txtIP(intNAD).Text = "" Then GoTo NextNAD
             If txtIP(intNAD).Text = "None" Then GoTo NextNAD
 

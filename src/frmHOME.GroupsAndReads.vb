@@ -7,7 +7,6 @@ Partial Class frmHOME
 
     Private Sub cmdLSU_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
         Dim Y As Object
-        Dim lp As Object
         On Error GoTo cmd_err
         l1.Visible = True
         l2.Visible = True
@@ -156,48 +155,47 @@ cmd_err:
             intAM = 128
             intAL = 128
         End If
-        Dim spsf As Double
-        Dim holps As String
-        Dim p As Short
-        spsf = Val(txtPD.Text)
+        Dim dblPD As Double
+        Dim strHex As String
+        dblPD = Val(txtPD.Text)
         ' The duration is sent inverted. For example, txtPD = 100 gives 65435 = FF9B, so ipHb =
         ' 255 and ipLb = 155, sent low byte first. The hex text is padded to the four digits the
         ' loop reads, so inputs above 61439 keep their leading zeros.
-        spsf = 65535 - spsf
-        cs = Microsoft.VisualBasic.Right("000" & Hex(spsf), 4)
+        dblPD = 65535 - dblPD
+        cs = Microsoft.VisualBasic.Right("000" & Hex(dblPD), 4)
         For intCount = 1 To 4
-            holps = Mid(cs, intCount, 1)
-            If holps = "F" Then
+            strHex = Mid(cs, intCount, 1)
+            If strHex = "F" Then
                 intIPa(intCount) = 15
-            ElseIf holps = "E" Then
+            ElseIf strHex = "E" Then
                 intIPa(intCount) = 14
-            ElseIf holps = "D" Then
+            ElseIf strHex = "D" Then
                 intIPa(intCount) = 13
-            ElseIf holps = "C" Then
+            ElseIf strHex = "C" Then
                 intIPa(intCount) = 12
-            ElseIf holps = "B" Then
+            ElseIf strHex = "B" Then
                 intIPa(intCount) = 11
-            ElseIf holps = "A" Then
+            ElseIf strHex = "A" Then
                 intIPa(intCount) = 10
-            ElseIf holps = "9" Then
+            ElseIf strHex = "9" Then
                 intIPa(intCount) = 9
-            ElseIf holps = "8" Then
+            ElseIf strHex = "8" Then
                 intIPa(intCount) = 8
-            ElseIf holps = "7" Then
+            ElseIf strHex = "7" Then
                 intIPa(intCount) = 7
-            ElseIf holps = "6" Then
+            ElseIf strHex = "6" Then
                 intIPa(intCount) = 6
-            ElseIf holps = "5" Then
+            ElseIf strHex = "5" Then
                 intIPa(intCount) = 5
-            ElseIf holps = "4" Then
+            ElseIf strHex = "4" Then
                 intIPa(intCount) = 4
-            ElseIf holps = "3" Then
+            ElseIf strHex = "3" Then
                 intIPa(intCount) = 3
-            ElseIf holps = "2" Then
+            ElseIf strHex = "2" Then
                 intIPa(intCount) = 2
-            ElseIf holps = "1" Then
+            ElseIf strHex = "1" Then
                 intIPa(intCount) = 1
-            ElseIf holps = "0" Then
+            ElseIf strHex = "0" Then
                 intIPa(intCount) = 0
             End If
         Next intCount
@@ -216,20 +214,20 @@ cmd_err:
             b(intCount) = Mid(cs, intCount, 1)
         Next intCount
         checkSum()
-        Dim w() As Byte
-        w = New Byte() {&HEES, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFBS, &HFFS, CByte(ipLb), CByte(ipHb), CByte(c(1)), CByte(c(2))}
-        SerialPort1.Write(w, 0, 15)
+        Dim sendTel() As Byte
+        sendTel = New Byte() {&HEES, &HF0S, &HFFS, CByte(intAH), CByte(intAM), CByte(intAL), CByte(t(1)), CByte(t(2)), CByte(t(3)), &HFBS, &HFFS, CByte(ipLb), CByte(ipHb), CByte(c(1)), CByte(c(2))}
+        SerialPort1.Write(sendTel, 0, 15)
         ' The interval is the duration times ten plus 2000 ms, so 100 gives 3000 ms.
         tmrLIMIT.Interval = (Val(txtPD.Text) * 10) + 2000
         tmrLIMIT.Enabled = True
     End Sub
 	Private Sub cmdEG_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdEG.Click
-        Dim i21 As Short = 0
+        Dim response As Short = 0
         Dim EG() As Byte
         Beep()
-        i21 = MsgBox("*** CAUTION***, ERASE ALL GROUP ADDRESSES?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question)
-        ' MsgBox returns 2 for Cancel; any other answer goes on to erase.
-        If i21 = 2 Then
+        response = MsgBox("*** CAUTION***, ERASE ALL GROUP ADDRESSES?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question)
+        ' Any answer but Cancel goes on to erase.
+        If response = MsgBoxResult.Cancel Then
             Exit Sub
         End If
         Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -267,7 +265,6 @@ cmd_err:
 	End Sub
 	Private Sub cmdGAC_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGAC.Click
         Dim X As Object
-        Dim lp As Object
         For X = 7 To 15 Step 1
             txtGroupAddr(X).Text = ""
             ' This restores the 6-character layout that cmdLSU widens.
@@ -291,7 +288,6 @@ cmd_err:
 	End Sub
 	Private Sub cmdGetAddress_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGetAddress.Click
         Dim X As Object
-        Dim lp As Object
         SerialPort1.DiscardInBuffer()
         txtBOTH.Text = ""
         optSingle.Checked = False
@@ -323,7 +319,6 @@ cmd_err:
 	
     Private Sub cmdGetga_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdGetga.Click
         Dim X As Object
-        Dim lp As Object
         cmdGroupSet.Enabled = True
         SerialPort1.DiscardInBuffer()
         For X = 7 To 15 Step 1
@@ -385,8 +380,6 @@ cmd_err:
         intAM = 128
         intAL = 128
         Dim Q(13) As Byte
-        Dim n1 As Short
-        Dim n2 As Short
         If optRun.Checked = True Then
             ' 1103 = 0xDC + 0xF4 + 0xFF + 3 * 0x80. The 1097 below uses 0xD6 in place of 0xDC.
             cs = Hex(1103 + total)
@@ -404,12 +397,12 @@ cmd_err:
             ReadReply(14)
             Wait()
             Wait()
-            spud = rcvBuf(9)
+            spf = rcvBuf(9)
             sps = rcvBuf(11)
             ' Speeds arrive inverted as single bytes, so 0xF0 shows as 15.
-            spud = 255 - spud
+            spf = 255 - spf
             sps = 255 - sps
-            txtSpf.Text = CStr(spud)
+            txtSpf.Text = CStr(spf)
             txtSps.Text = CStr(sps)
             On Error GoTo 0
             Exit Sub
@@ -430,9 +423,9 @@ cmd_err:
             ReadReply(15)
             Wait()
             Wait()
-            spud = rcvBuf(10)
-            spud = 255 - spud
-            txtSpf.Text = CStr(spud)
+            spf = rcvBuf(10)
+            spf = 255 - spf
+            txtSpf.Text = CStr(spf)
             On Error GoTo 0
             Exit Sub
         End If

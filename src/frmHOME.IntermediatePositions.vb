@@ -577,7 +577,7 @@ Partial Friend Class frmHOME
 	Private Sub cmdSetIPs_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetIPs.Click
 		Me.Cursor = Cursors.WaitCursor
 		intFlag = 1
-        h = 15
+        intLastIP = 15
 
         If optSingle.Checked = True Then
             GetPP_ST50()

@@ -7,7 +7,6 @@ Partial Friend Class frmHOME
 	
     Private Sub cmdRESET_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRESET.Click
         Dim rep As Short
-        Dim intResult As Short
 		Dim IR(11) As Byte
         Beep()
         rep = MsgBox("*** WARNING ***, YOU ARE ABOUT TO COMPLETELY RESET MOTOR(S), ALL DATA WILL BE LOST - INCLUDING LIMITS!!!!! CONTINUE?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Reset Motor!")
@@ -134,48 +133,48 @@ Partial Friend Class frmHOME
 			intAL = 128
 		End If
 		
-		Dim CI As String
-        Dim a As Double
+		Dim strHex As String
+        Dim dblNBL As Double
         
-		a = Val(txtNBL.Text)
+		dblNBL = Val(txtNBL.Text)
 		' Example: 1000 gives 64535, hex "FC17", so ipHb is 252 and ipLb is 23. The hex text is
 		' padded to the four digits parsed below, so inputs above 61439 keep their leading zeros.
-		a = 65535 - a
+		dblNBL = 65535 - dblNBL
         
-        cs = VB.Right("000" & VB.Hex(a), 4)
+        cs = VB.Right("000" & VB.Hex(dblNBL), 4)
         For intCount = 1 To 4
-            CI = VB.Mid(cs, intCount, 1)
-            If CI = "F" Then
+            strHex = VB.Mid(cs, intCount, 1)
+            If strHex = "F" Then
                 intIPa(intCount) = 15
-            ElseIf CI = "E" Then 
+            ElseIf strHex = "E" Then 
                 intIPa(intCount) = 14
-            ElseIf CI = "D" Then 
+            ElseIf strHex = "D" Then 
                 intIPa(intCount) = 13
-            ElseIf CI = "C" Then 
+            ElseIf strHex = "C" Then 
                 intIPa(intCount) = 12
-            ElseIf CI = "B" Then 
+            ElseIf strHex = "B" Then 
                 intIPa(intCount) = 11
-            ElseIf CI = "A" Then 
+            ElseIf strHex = "A" Then 
                 intIPa(intCount) = 10
-            ElseIf CI = "9" Then 
+            ElseIf strHex = "9" Then 
                 intIPa(intCount) = 9
-            ElseIf CI = "8" Then 
+            ElseIf strHex = "8" Then 
                 intIPa(intCount) = 8
-            ElseIf CI = "7" Then 
+            ElseIf strHex = "7" Then 
                 intIPa(intCount) = 7
-            ElseIf CI = "6" Then 
+            ElseIf strHex = "6" Then 
                 intIPa(intCount) = 6
-            ElseIf CI = "5" Then 
+            ElseIf strHex = "5" Then 
                 intIPa(intCount) = 5
-            ElseIf CI = "4" Then 
+            ElseIf strHex = "4" Then 
                 intIPa(intCount) = 4
-            ElseIf CI = "3" Then 
+            ElseIf strHex = "3" Then 
                 intIPa(intCount) = 3
-            ElseIf CI = "2" Then 
+            ElseIf strHex = "2" Then 
                 intIPa(intCount) = 2
-            ElseIf CI = "1" Then 
+            ElseIf strHex = "1" Then 
                 intIPa(intCount) = 1
-            ElseIf CI = "0" Then 
+            ElseIf strHex = "0" Then 
                 intIPa(intCount) = 0
             Else
             End If
@@ -238,14 +237,14 @@ Partial Friend Class frmHOME
 	End Sub
 	
 	Private Sub cmdSetLock_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetLock.Click
-        Dim intL As Short
+        Dim intGroupSum As Short
 		Dim IR() As Byte
 		lblELo.Text = ""
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
         
 		lblError.Text = ""
 		
-		On Error GoTo Noetx
+		On Error GoTo SetLockErr
 		If optGroup.Checked = True Then
             intAH = v(1)
             intAM = v(2)
@@ -253,7 +252,7 @@ Partial Friend Class frmHOME
             t(1) = 255
             t(2) = 255
             t(3) = 255
-            intL = intAH + intAM + intAL + 765
+            intGroupSum = intAH + intAM + intAL + 765
 		Else
 			intAH = 128
 			intAM = 128
@@ -262,15 +261,15 @@ Partial Friend Class frmHOME
 		
         Dim intLABData As Short
         ' The lock value is sent inverted. Non-numeric text, or a value outside 0 to 255 when it
-        ' is stored as a Byte, jumps to Noetx.
+        ' is stored as a Byte, jumps to SetLockErr.
         intLABData = 255 - CDbl(txtLock.Text)
 
         ' 1368 is 233 + 242 + 255 + 254 plus 3 × 128. The group form uses the fixed bytes alone
-        ' (984), because intL already adds the three address bytes and 765.
+        ' (984), because intGroupSum already adds the three address bytes and 765.
         cs = VB.Hex(1368 + intLABData + total)
         
 		If optGroup.Checked = True Then
-            cs = VB.Hex(984 + intLABData + intL)
+            cs = VB.Hex(984 + intLABData + intGroupSum)
 		Else
 			
 		End If
@@ -307,7 +306,7 @@ Partial Friend Class frmHOME
         ' 128, and 915 is those fixed bytes alone.
         cs = VB.Hex(1299 + intLABData + total)
         If optGroup.Checked = True Then
-            cs = VB.Hex(915 + intLABData + intL)
+            cs = VB.Hex(915 + intLABData + intGroupSum)
         Else
 			
 		End If
@@ -359,7 +358,7 @@ Partial Friend Class frmHOME
 		On Error GoTo 0
 		Exit Sub
 		
-Noetx: 
+SetLockErr: 
 		Beep()
 		Beep()
         Me.Cursor = System.Windows.Forms.Cursors.Default
@@ -444,7 +443,7 @@ Noetx:
                 Exit Sub
 			End If
 			'-----------------------------------------
-            Dim intFS, i, intSS As Short
+            Dim intFS, intSS As Short
             Dim IR() As Byte
 			intFS = 255 - CDbl(txtSpf.Text)
 			intSS = 255 - CDbl(txtSps.Text)
@@ -494,7 +493,7 @@ Noetx:
                 Exit Sub
             End If
 			
-            Dim intFS, i As Short
+            Dim intFS As Short
             Dim IR() As Byte
 			intFS = 255 - CDbl(txtSpf.Text)
             ' 1618 is 230 + 241 + 255 + 253 + 255 plus 3 × 128.

@@ -104,7 +104,7 @@ Partial Friend Class frmHOME
 
 	Private intChange As Short
 
-	Private spud As Short
+	Private spf As Short
 	Private sps As Short
 
 	'********************************************************************
@@ -119,7 +119,7 @@ Partial Friend Class frmHOME
 
 	Private ipNAD As String
 
-	Private h As Short
+	Private intLastIP As Short
 
 	Private intABL As Integer
 	Private intMAB As Short

@@ -293,13 +293,13 @@ errGetLockStatusST30:
         Dim i As Object
         On Error GoTo SeriErr
         ' When intFlag is 1, the positions the user typed are kept. Otherwise evenly spaced
-        ' positions are filled in: intIpp = 100 with h = 2 gives 100, 200, 300.
+        ' positions are filled in: intIpp = 100 with intLastIP = 2 gives 100, 200, 300.
         If intFlag = 1 Then
         Else
             For i = 0 To 15
                 txtIP(i).Text = ""
             Next
-            For i = 0 To h
+            For i = 0 To intLastIP
                 txtIP(i).Text = intIpp + (i * intIpp)
             Next
         End If
@@ -320,7 +320,7 @@ errGetLockStatusST30:
             intAM = &H80
             intAL = &H80
         End If
-        For i = 0 To h
+        For i = 0 To intLastIP
             If txtIP(i).Text = "" Then GoTo Skip
             If txtIP(i).Text = "None" Then GoTo Skip
             If optGroup.Checked = True Then GoTo SendPosition

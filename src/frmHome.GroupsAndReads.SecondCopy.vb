@@ -150,52 +150,52 @@ cmdLSU_Click_Error:
             intAM = &H80
             intAL = &H80
         End If
-        Dim s2 As Double
-        Dim ss As String
+        Dim dblPD As Double
+        Dim strHex As String
 
-        s2 = Val(txtPD.Text)
-        s2 = 65535 - s2
-        cs = Microsoft.VisualBasic.Right("000" & Hex(s2), 4)
+        dblPD = Val(txtPD.Text)
+        dblPD = 65535 - dblPD
+        cs = Microsoft.VisualBasic.Right("000" & Hex(dblPD), 4)
         ' Reads exactly four hex digits; the padding above keeps them in place for txtPD above
         ' 61439.
         For intCount = 1 To 4
-            ss = Mid(cs, intCount, 1)
-            If ss = "F" Then
+            strHex = Mid(cs, intCount, 1)
+            If strHex = "F" Then
                 intIPa(intCount) = &HF
-            ElseIf ss = "E" Then
+            ElseIf strHex = "E" Then
                 intIPa(intCount) = &HE
-            ElseIf ss = "D" Then
+            ElseIf strHex = "D" Then
                 intIPa(intCount) = &HD
-            ElseIf ss = "C" Then
+            ElseIf strHex = "C" Then
                 intIPa(intCount) = &HC
-            ElseIf ss = "B" Then
+            ElseIf strHex = "B" Then
                 intIPa(intCount) = &HB
-            ElseIf ss = "A" Then
+            ElseIf strHex = "A" Then
                 intIPa(intCount) = &HA
-            ElseIf ss = "9" Then
+            ElseIf strHex = "9" Then
                 intIPa(intCount) = 9
-            ElseIf ss = "8" Then
+            ElseIf strHex = "8" Then
                 intIPa(intCount) = 8
-            ElseIf ss = "7" Then
+            ElseIf strHex = "7" Then
                 intIPa(intCount) = 7
-            ElseIf ss = "6" Then
+            ElseIf strHex = "6" Then
                 intIPa(intCount) = 6
-            ElseIf ss = "5" Then
+            ElseIf strHex = "5" Then
                 intIPa(intCount) = 5
-            ElseIf ss = "4" Then
+            ElseIf strHex = "4" Then
                 intIPa(intCount) = 4
-            ElseIf ss = "3" Then
+            ElseIf strHex = "3" Then
                 intIPa(intCount) = 3
-            ElseIf ss = "2" Then
+            ElseIf strHex = "2" Then
                 intIPa(intCount) = 2
-            ElseIf ss = "1" Then
+            ElseIf strHex = "1" Then
                 intIPa(intCount) = 1
-            ElseIf ss = "0" Then
+            ElseIf strHex = "0" Then
                 intIPa(intCount) = 0
             Else
             End If
         Next
-        ' Joins the digits into bytes. For txtPD 1000, s2 is 64535 = FC17, so ipHb is 252 and ipLb
+        ' Joins the digits into bytes. For txtPD 1000, dblPD is 64535 = FC17, so ipHb is 252 and ipLb
         ' is 23.
         ipHb = intIPa(1) * 16
         ipHb = ipHb + intIPa(2)
@@ -213,9 +213,9 @@ cmdLSU_Click_Error:
         checkSum()
         ' The position goes out low byte first (ipLb, then ipHb). The 15 in the Write below must
         ' match this array's length.
-        Dim bc() As Byte = {238, &HF0, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), &HFB, &HFF, ipLb, ipHb, c(1), c(2)}
+        Dim sendTel() As Byte = {238, &HF0, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), &HFB, &HFF, ipLb, ipHb, c(1), c(2)}
 
-        SerialPort1.Write(bc, 0, 15)
+        SerialPort1.Write(sendTel, 0, 15)
         ' The timer delay grows with the target position. For txtPD 1000 it is 1000 * 10 + 2000 =
         ' 12000 ms. The wait cursor is not reset in this method.
         tmrLIMIT.Interval = Val(txtPD.Text) * 10 + 2000
@@ -401,12 +401,12 @@ cmdLSU_Click_Error:
             SerialPort1.ReadTimeout = 200
             ReadReply(14)
             Wait() : Wait()
-            spud = rcvBuf(9)
+            spf = rcvBuf(9)
             sps = rcvBuf(11)
             ' Speeds come back inverted. A byte of 225 shows as 30.
-            spud = 255 - spud
+            spf = 255 - spf
             sps = 255 - sps
-            txtSpf.Text = spud
+            txtSpf.Text = spf
             txtSps.Text = sps
             On Error GoTo 0
             Exit Sub
@@ -424,9 +424,9 @@ cmdLSU_Click_Error:
             ReadReply(15)
             Wait() : Wait()
             ' The ramp reply carries its value at byte 10, not byte 9, and has no slow speed.
-            spud = rcvBuf(10)
-            spud = 255 - spud
-            txtSpf.Text = spud
+            spf = rcvBuf(10)
+            spf = 255 - spf
+            txtSpf.Text = spf
             On Error GoTo 0
             Exit Sub
         End If

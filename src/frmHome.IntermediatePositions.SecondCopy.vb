@@ -532,7 +532,7 @@ Partial Class frmHome
 	Private Sub cmdSetIPs_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetIPs.Click
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		intFlag = 1
-		h = 15
+		intLastIP = 15
 
 		If optSingle.Checked Then
 			GetPP_ST50()

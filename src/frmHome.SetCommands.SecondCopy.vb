@@ -5,14 +5,14 @@ Partial Friend Class frmHome
     Inherits System.Windows.Forms.Form
 
     Private Sub cmdRESET_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRESET.Click
-        Dim intBee As Short
+        Dim response As Short
         Dim sendDataRES() As Byte
 
         Beep()
-        intBee = MsgBox("*** WARNING ***, YOU ARE ABOUT TO COMPLETELY RESET MOTOR(S), ALL DATA WILL BE LOST - INCLUDING LIMITS!!!!! CONTINUE?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Reset Motor!")
+        response = MsgBox("*** WARNING ***, YOU ARE ABOUT TO COMPLETELY RESET MOTOR(S), ALL DATA WILL BE LOST - INCLUDING LIMITS!!!!! CONTINUE?", MsgBoxStyle.OkCancel + MsgBoxStyle.Question, "Reset Motor!")
 
         'is it ok
-        If intBee = 2 Then
+        If response = MsgBoxResult.Cancel Then
             Exit Sub
         End If
 
@@ -229,10 +229,10 @@ Partial Friend Class frmHome
     Private Sub cmdSetLock_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSetLock.Click
         Dim sendCLD() As Byte
         Dim LockValue As Short
-        ' This local Totalg hides the class field and already holds the group address plus the
+        ' intGroupSum holds the group address plus the
         ' three FF target bytes (255 * 3), which is why the group constants 984 and 915 leave them
         ' out.
-        Dim Totalg As Short
+        Dim intGroupSum As Short
         lblELo.Text = ""
         'set to busy cursor:
         Me.Cursor = Cursors.WaitCursor
@@ -248,23 +248,21 @@ Partial Friend Class frmHome
             t(1) = &HFF
             t(2) = &HFF
             t(3) = &HFF
-            Totalg = intAH + intAM + intAL + (255 * 3)
+            intGroupSum = intAH + intAM + intAL + (255 * 3)
         Else
             intAH = &H80
             intAM = &H80
             intAL = &H80
         End If
 
-        Dim itemp As Double
         ' The lock level is sent as 255 minus the entry, e.g. 3 becomes 252. Non-numeric text, or
         ' a result outside 0 to 255 when stored into a byte, raises an error that jumps to
         ' CLDError.
-        itemp = (255 - CDbl(txtLock.Text))
-        LockValue = CShort(itemp)
+        LockValue = CShort(255 - CDbl(txtLock.Text))
         ' 1368 is E9+F2+FF+80+80+80+FE, and 984 is the same sum without the three 80 bytes.
         cs = Hex$(1368 + LockValue + total)
         If optGroup.Checked = True Then
-            cs = Hex$(984 + LockValue + Totalg)
+            cs = Hex$(984 + LockValue + intGroupSum)
         End If 'when multiple NO 
         For intCount = 1 To Len(cs)
             b(intCount) = Mid(cs, intCount, 1)
@@ -282,7 +280,7 @@ Partial Friend Class frmHome
         sendCLD(7) = t(2)
         sendCLD(8) = t(3)
         sendCLD(9) = &HFE
-        sendCLD(10) = CShort(LockValue)
+        sendCLD(10) = LockValue
         sendCLD(11) = c(1)
         sendCLD(12) = c(2)
         SerialPort1.Write(sendCLD, 0, 13)
@@ -296,7 +294,7 @@ Partial Friend Class frmHome
         ' 1299 is A4+F1+FF+80+80+80+FF plus the zero byte.
         cs = Hex$(1299 + LockValue + total)
         If optGroup.Checked = True Then
-            cs = Hex$(915 + LockValue + Totalg)
+            cs = Hex$(915 + LockValue + intGroupSum)
         End If 'when multiple NO 
         For intCount = 1 To Len(cs)
             b(intCount) = Mid(cs, intCount, 1)
@@ -315,7 +313,7 @@ Partial Friend Class frmHome
         sendCLD(8) = t(3)
         sendCLD(9) = &HFF
         sendCLD(10) = 0
-        sendCLD(11) = CShort(LockValue)
+        sendCLD(11) = LockValue
         sendCLD(12) = c(1)
         sendCLD(13) = c(2)
         SerialPort1.Write(sendCLD, 0, 14)
@@ -437,11 +435,8 @@ CLDError:
             End If
 
             'value to hex
-            Dim itemp As Double
-            itemp = (255 - CDbl(txtSpf.Text))
-            chrSpeedF = CShort(itemp)
-            itemp = (255 - CDbl(txtSps.Text))
-            chrSpeedS = CShort(itemp)
+            chrSpeedF = CShort(255 - CDbl(txtSpf.Text))
+            chrSpeedS = CShort(255 - CDbl(txtSps.Text))
             ' 1116 is EC+F1+FF+80+80+80. The fast value is added twice because it fills both bytes
             ' 9 and 10.
             cs = Hex$(1116 + chrSpeedF + chrSpeedF + chrSpeedS + total)
@@ -485,9 +480,7 @@ CLDError:
             End If
 
             'value to hex
-            Dim itemp As Double
-            itemp = (255 - CDbl(txtSpf.Text))
-            chrSpeedF = CShort(itemp)
+            chrSpeedF = CShort(255 - CDbl(txtSpf.Text))
             ' 1618 is E6+F1+FF+80+80+80+FD+FF.
             cs = Hex$(1618 + chrSpeedF + total)
             For intCount = 1 To Len(cs)
