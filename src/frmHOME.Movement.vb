@@ -13,7 +13,7 @@ Partial Friend Class frmHOME
 	''' </summary>
 	Private Sub cmdMovement_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdMovement.Click
 		Dim Index As Short = cmdMovement.GetIndex(eventSender)
-		Dim X1 As Object
+		Dim invValue As Object
 		'Code for manual Movement.
 		Dim t1 As Object
 
@@ -32,7 +32,7 @@ Partial Friend Class frmHOME
 			Case "ERROR"
 				Beep()
 				txtAddress.Text = "ERROR"
-				txtAddress.BackColor = ColorTranslator.FromOle(&HFF)
+				txtAddress.BackColor = ColorTranslator.FromOle(RED)
 
 				optSingle.Checked = False
 
@@ -227,9 +227,7 @@ Partial Friend Class frmHOME
 				X3(9) = &HFF
 				X3(10) = c(1)
 				X3(11) = c(2)
-				Dim X2() As Byte
-				X2 = X3
-				SerialPort1.Write((X2), 0, 12)
+				SerialPort1.Write(X3, 0, 12)
 				Wait()                               'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -263,9 +261,7 @@ Partial Friend Class frmHOME
 				X5(12) = &HFF
 				X5(13) = c(1)
 				X5(14) = c(2)
-				Dim X4() As Byte
-				X4 = X5
-				SerialPort1.Write((X4), 0, 15)
+				SerialPort1.Write(X5, 0, 15)
 				Wait()                               'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -301,14 +297,12 @@ Partial Friend Class frmHOME
 				X7(12) = &HFF
 				X7(13) = c(1)
 				X7(14) = c(2)
-				Dim X6() As Byte
-				X6 = X7
-				SerialPort1.Write((X6), 0, 15)
+				SerialPort1.Write(X7, 0, 15)
 				Wait()                               'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
 
-			' FB, F0, FF, FA, FF, FF sum to 1506, which gives 1890 with the 128s. X1 is added
+			' FB, F0, FF, FA, FF, FF sum to 1506, which gives 1890 with the 128s. invValue is added
 			' separately because it varies.
 			Case 3
 				'relative position
@@ -317,9 +311,9 @@ Partial Friend Class frmHOME
 
 				If txtValue(1).Text < 10 Or txtValue(1).Text > 255 Then GoTo theEnd
 				' The entry is sent inverted, so 10 becomes 245 and 255 becomes 0.
-				X1 = 255 - txtValue(1).Text
-				cs = Hex$(1890 + X1 + total)
-				If optGroup.Checked = True Then cs = Hex$(2271 + X1 + Totalg)
+				invValue = 255 - txtValue(1).Text
+				cs = Hex$(1890 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex$(2271 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid$(cs, intCount, 1)
 				Next intCount
@@ -336,14 +330,12 @@ Partial Friend Class frmHOME
 				X9(7) = t(2)
 				X9(8) = t(3)
 				X9(9) = &HFA
-				X9(10) = X1
+				X9(10) = invValue
 				X9(11) = &HFF
 				X9(12) = &HFF
 				X9(13) = c(1)
 				X9(14) = c(2)
-				Dim X8() As Byte
-				X8 = X9
-				SerialPort1.Write((X8), 0, 15)
+				SerialPort1.Write(X9, 0, 15)
 				Wait()                              'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -355,9 +347,9 @@ Partial Friend Class frmHOME
 				lblError.Text = ""
 
 				If txtValue(2).Text < 10 Or txtValue(2).Text > 255 Then GoTo theEnd
-				X1 = 255 - txtValue(2).Text
-				cs = Hex$(1891 + X1 + total)
-				If optGroup.Checked = True Then cs = Hex$(2272 + X1 + Totalg)
+				invValue = 255 - txtValue(2).Text
+				cs = Hex$(1891 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex$(2272 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid$(cs, intCount, 1)
 				Next intCount
@@ -374,14 +366,12 @@ Partial Friend Class frmHOME
 				X11(7) = t(2)
 				X11(8) = t(3)
 				X11(9) = &HFB
-				X11(10) = X1
+				X11(10) = invValue
 				X11(11) = &HFF
 				X11(12) = &HFF
 				X11(13) = c(1)
 				X11(14) = c(2)
-				Dim X10() As Byte
-				X10 = X11
-				SerialPort1.Write((X10), 0, 15)
+				SerialPort1.Write(X11, 0, 15)
 				Wait()                                'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -393,9 +383,9 @@ Partial Friend Class frmHOME
 				On Error GoTo theEnd
 				lblError.Text = ""
 
-				X1 = 255 - txtValue(3).Text
-				cs = Hex$(1892 + X1 + total)
-				If optGroup.Checked = True Then cs = Hex$(2273 + X1 + Totalg)
+				invValue = 255 - txtValue(3).Text
+				cs = Hex$(1892 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex$(2273 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid$(cs, intCount, 1)
 				Next intCount
@@ -412,14 +402,12 @@ Partial Friend Class frmHOME
 				X13(7) = t(2)
 				X13(8) = t(3)
 				X13(9) = &HFC
-				X13(10) = X1
+				X13(10) = invValue
 				X13(11) = &HFF
 				X13(12) = &HFF
 				X13(13) = c(1)
 				X13(14) = c(2)
-				Dim X12() As Byte
-				X12 = X13
-				SerialPort1.Write((X12), 0, 15)
+				SerialPort1.Write(X13, 0, 15)
 				Wait()                                 'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -429,13 +417,13 @@ Partial Friend Class frmHOME
 				On Error GoTo theEnd
 				lblError.Text = ""
 
-				X1 = 255 - txtValue(4).Text
+				invValue = 255 - txtValue(4).Text
 
-				' X1 above 245 means an entry below 10, the same floor that cases 3 and 4 check.
-				If X1 > 245 Then GoTo theEnd
+				' invValue above 245 means an entry below 10, the same floor that cases 3 and 4 check.
+				If invValue > 245 Then GoTo theEnd
 
-				cs = Hex$(1893 + X1 + total)
-				If optGroup.Checked = True Then cs = Hex$(2274 + X1 + Totalg)
+				cs = Hex$(1893 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex$(2274 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid$(cs, intCount, 1)
 				Next intCount
@@ -452,14 +440,12 @@ Partial Friend Class frmHOME
 				X15(7) = t(2)
 				X15(8) = t(3)
 				X15(9) = &HFD
-				X15(10) = X1
+				X15(10) = invValue
 				X15(11) = &HFF
 				X15(12) = &HFF
 				X15(13) = c(1)
 				X15(14) = c(2)
-				Dim X14() As Byte
-				X14 = X15
-				SerialPort1.Write((X14), 0, 15)
+				SerialPort1.Write(X15, 0, 15)
 				Wait()                                    'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -509,11 +495,9 @@ Partial Friend Class frmHOME
 				strAB = VB.Right("000" & Hex$(intABL), 4)
 
 				'step 2 - convert hex string into seperate value
-				Dim X17 As String
 				For intCount = 1 To 4
 					strT(intCount) = VB.Mid(strAB, intCount, 1)
-					X17 = strT(intCount)
-					Select Case X17
+					Select Case strT(intCount)
 						Case "0"
 							intT(intCount) = 0
 						Case "1"
@@ -584,9 +568,7 @@ Partial Friend Class frmHOME
 				X19(12) = &HFF
 				X19(13) = c(1)
 				X19(14) = c(2)
-				Dim X18() As Byte
-				X18 = X19
-				SerialPort1.Write((X18), 0, 15)
+				SerialPort1.Write(X19, 0, 15)
 				Wait()                                'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -601,15 +583,15 @@ Partial Friend Class frmHOME
 
 				If (intCount >= 0 And intCount < 101) = True Then
 					' 0 % is sent as 255 and 100 % as 155.
-					X1 = 255 - intCount
+					invValue = 255 - intCount
 				Else
 					GoTo theEnd2
 				End If
 
 				' 1508 for FC, F0, FF, FB, FF, FF plus 384 gives 1892. This is the same constant
 				' as case 5 even though the header and byte 9 differ.
-				cs = Hex$(1892 + X1 + total)
-				If optGroup.Checked = True Then cs = Hex$(2273 + X1 + Totalg)
+				cs = Hex$(1892 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex$(2273 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid$(cs, intCount, 1)
 				Next intCount
@@ -626,78 +608,76 @@ Partial Friend Class frmHOME
 				X22(7) = t(2)
 				X22(8) = t(3)
 				X22(9) = &HFB
-				X22(10) = X1
+				X22(10) = invValue
 				X22(11) = &HFF
 				X22(12) = &HFF
 				X22(13) = c(1)
 				X22(14) = c(2)
-				Dim X21() As Byte
-				X21 = X22
-				SerialPort1.Write((X21), 0, 15)
+				SerialPort1.Write(X22, 0, 15)
 				Wait()                                 'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
 
 			Case 9
 				'move to Predefine Position
-				Dim X23 As String
-				Dim X24 As Short
-				Dim F1 As Short
+				Dim strPreset As String
+				Dim intPresetCode As Short
+				Dim errFlag As Short
 
-				X23 = txtValue(7).Text
-				F1 = 0
+				strPreset = txtValue(7).Text
+				errFlag = 0
 				' Presets are sent as 255 minus the number: 1 is FE, 9 is F6 and 16 is EF.
 				If Len(txtValue(7).Text) = 1 Then
-					Select Case X23
+					Select Case strPreset
 						Case "1"
-							X24 = &HFE
+							intPresetCode = &HFE
 						Case "2"
-							X24 = &HFD
+							intPresetCode = &HFD
 						Case "3"
-							X24 = &HFC
+							intPresetCode = &HFC
 						Case "4"
-							X24 = &HFB
+							intPresetCode = &HFB
 						Case "5"
-							X24 = &HFA
+							intPresetCode = &HFA
 						Case "6"
-							X24 = &HF9
+							intPresetCode = &HF9
 						Case "7"
-							X24 = &HF8
+							intPresetCode = &HF8
 						Case "8"
-							X24 = &HF7
+							intPresetCode = &HF7
 						Case "9"
-							X24 = &HF6
+							intPresetCode = &HF6
 						Case Else
 							Beep()
 							Beep()
 							lblError.Text = "ERROR: Must Enter numbers 1 - 16"
-							F1 = 1
+							errFlag = 1
 							Exit Sub
 					End Select
 				Else
 					' Two-character entries take their code from the second digit only. The first
-					' digit must be 1, otherwise F1 is set.
-					X23 = VB.Mid(txtValue(7).Text, 2, 1)
-					Select Case X23
+					' digit must be 1, otherwise errFlag is set.
+					strPreset = VB.Mid(txtValue(7).Text, 2, 1)
+					Select Case strPreset
 						Case "0"
-							X24 = &HF5
+							intPresetCode = &HF5
 						Case "1"
-							X24 = &HF4
+							intPresetCode = &HF4
 						Case "2"
-							X24 = &HF3
+							intPresetCode = &HF3
 						Case "3"
-							X24 = &HF2
+							intPresetCode = &HF2
 						Case "4"
-							X24 = &HF1
+							intPresetCode = &HF1
 						Case "5"
-							X24 = &HF0
+							intPresetCode = &HF0
 						Case "6"
-							X24 = &HEF
+							intPresetCode = &HEF
 						Case Else
 							Beep()
 							Beep()
 							lblError.Text = "ERROR: Must Enter numbers 1 - 16"
-							F1 = 1
+							errFlag = 1
 							Exit Sub
 					End Select
 
@@ -705,21 +685,21 @@ Partial Friend Class frmHOME
 						Case "1"
 						Case Else
 							lblError.Text = "ERROR: Must Enter numbers 1 - 16"
-							F1 = 1
+							errFlag = 1
 					End Select
 				End If
 
-				cs = Hex$(1894 + X24 + total)
-				If optGroup.Checked = True Then cs = Hex$(2275 + X24 + Totalg)
+				cs = Hex$(1894 + intPresetCode + total)
+				If optGroup.Checked = True Then cs = Hex$(2275 + intPresetCode + Totalg)
 
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid$(cs, intCount, 1)
 				Next intCount
 				checkSum()
 
-				' When F1 is 1 no frame goes out and the entry is cleared below. The sending path
+				' When errFlag is 1 no frame goes out and the entry is cleared below. The sending path
 				' returns without Wait or DISABLE.
-				If F1 = 0 Then
+				If errFlag = 0 Then
 					Dim X27(14) As Byte
 					X27(0) = &HFC
 					X27(1) = &HF0
@@ -731,17 +711,15 @@ Partial Friend Class frmHOME
 					X27(7) = t(2)
 					X27(8) = t(3)
 					X27(9) = &HFD
-					X27(10) = X24
+					X27(10) = intPresetCode
 					X27(11) = &HFF
 					X27(12) = &HFF
 					X27(13) = c(1)
 					X27(14) = c(2)
-					Dim X26() As Byte
-					X26 = X27
-					SerialPort1.Write((X26), 0, 15)
+					SerialPort1.Write(X27, 0, 15)
 
 					lblError.Text = ""
-					F1 = 0
+					errFlag = 0
 
 					tmrReadPos.Enabled = True
 					Exit Sub
@@ -777,9 +755,7 @@ Partial Friend Class frmHOME
 				X29(12) = &HFF
 				X29(13) = c(1)
 				X29(14) = c(2)
-				Dim X28() As Byte
-				X28 = X29
-				SerialPort1.Write((X28), 0, 15)
+				SerialPort1.Write(X29, 0, 15)
 				Wait()                               'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement
@@ -811,9 +787,7 @@ Partial Friend Class frmHOME
 				X31(12) = &HFF
 				X31(13) = c(1)
 				X31(14) = c(2)
-				Dim X30() As Byte
-				X30 = X31
-				SerialPort1.Write((X30), 0, 15)
+				SerialPort1.Write(X31, 0, 15)
 				Wait()                               'wait until read end
 				tmrReadPos.Enabled = True
 				Call DISABLE 'diasble all buttons during movement

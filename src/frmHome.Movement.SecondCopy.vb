@@ -3,11 +3,11 @@ Option Explicit On
 Partial Friend Class frmHome
 	Inherits System.Windows.Forms.Form
 	Private Sub cmdMovement_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles _cmdMovement_0.Click, _cmdMovement_1.Click, _cmdMovement_7.Click, cmdMovement.Click
-		Dim KK As String
-		Dim startvalue As Short
+		Dim strPreset As String
+		Dim intPresetCode As Short
 		Dim ID As Short = cmdMovement.GetIndex(eventSender)
 		Dim n As Object
-		Dim variable As Object
+		Dim invValue As Object
 		Dim errFlag As Short
 		lblError.Text = ""
 		'''''''''''''''''''''''''''''''' Motor must be selected (address must be entered)
@@ -21,8 +21,8 @@ Partial Friend Class frmHome
 				'''''''''''''''''''''''''''''''' This should not be needed
 				' Before to fix a unknow reason that lead to the user having to press twice on the ENTER key
 				txtAddress.Text = "ERROR"
-				' OLE colour &HFF is red. &H80000005 is the system window colour.
-				txtAddress.BackColor = System.Drawing.ColorTranslator.FromOle(&HFF)
+				' &H80000005, below, is the system window colour.
+				txtAddress.BackColor = System.Drawing.ColorTranslator.FromOle(RED)
 				optSingle.Checked = False
 				For intCount = 0 To 11
 					cmdMovement(intCount).Enabled = False
@@ -233,9 +233,9 @@ Partial Friend Class frmHome
 				On Error GoTo 7
 				lblError.Text = ""
 				If txtValue(1).Text < 10 Or txtValue(1).Text > 255 Then GoTo 7
-				variable = 255 - txtValue(1).Text
-				cs = Hex(1890 + variable + total)
-				If optGroup.Checked = True Then cs = Hex(2271 + variable + Totalg)
+				invValue = 255 - txtValue(1).Text
+				cs = Hex(1890 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex(2271 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid(cs, intCount, 1)
 				Next 
@@ -251,7 +251,7 @@ Partial Friend Class frmHome
 				hexstr(7) = t(2)
 				hexstr(8) = t(3)
 				hexstr(9) = &HFA
-				hexstr(10) = variable
+				hexstr(10) = invValue
 				hexstr(11) = &HFF
 				hexstr(12) = &HFF
 				hexstr(13) = c(1)
@@ -265,9 +265,9 @@ Partial Friend Class frmHome
 				On Error GoTo 7
 				lblError.Text = ""
 				If txtValue(2).Text < 10 Or txtValue(2).Text > 255 Then GoTo 7
-				variable = 255 - txtValue(2).Text
-				cs = Hex(1891 + variable + total)
-				If optGroup.Checked = True Then cs = Hex(2272 + variable + Totalg)
+				invValue = 255 - txtValue(2).Text
+				cs = Hex(1891 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex(2272 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid(cs, intCount, 1)
 				Next 
@@ -283,7 +283,7 @@ Partial Friend Class frmHome
 				hexstr(7) = t(2)
 				hexstr(8) = t(3)
 				hexstr(9) = &HFB
-				hexstr(10) = variable
+				hexstr(10) = invValue
 				hexstr(11) = &HFF
 				hexstr(12) = &HFF
 				hexstr(13) = c(1)
@@ -297,9 +297,9 @@ Partial Friend Class frmHome
 				On Error GoTo 7
 				lblError.Text = ""
 				If txtValue(3).Text < 10 Or txtValue(3).Text > 255 Then GoTo 7
-				variable = 255 - txtValue(3).Text
-				cs = Hex(1892 + variable + total)
-				If optGroup.Checked = True Then cs = Hex(2273 + variable + Totalg)
+				invValue = 255 - txtValue(3).Text
+				cs = Hex(1892 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex(2273 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid(cs, intCount, 1)
 				Next 
@@ -315,7 +315,7 @@ Partial Friend Class frmHome
 				hexstr(7) = t(2)
 				hexstr(8) = t(3)
 				hexstr(9) = &HFC
-				hexstr(10) = variable
+				hexstr(10) = invValue
 				hexstr(11) = &HFF
 				hexstr(12) = &HFF
 				hexstr(13) = c(1)
@@ -328,11 +328,11 @@ Partial Friend Class frmHome
 			Case 6 'Open 50
 				On Error GoTo 7
 				lblError.Text = ""
-				variable = 255 - txtValue(4).Text
+				invValue = 255 - txtValue(4).Text
 				' A result above 245 means an entry below 10, which goes to label 7.
-				If variable > 245 Then GoTo 7
-				cs = Hex(1893 + variable + total)
-				If optGroup.Checked = True Then cs = Hex(2274 + variable + Totalg)
+				If invValue > 245 Then GoTo 7
+				cs = Hex(1893 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex(2274 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid(cs, intCount, 1)
 				Next 
@@ -348,7 +348,7 @@ Partial Friend Class frmHome
 				hexstr(7) = t(2)
 				hexstr(8) = t(3)
 				hexstr(9) = &HFD
-				hexstr(10) = variable
+				hexstr(10) = invValue
 				hexstr(11) = &HFF
 				hexstr(12) = &HFF
 				hexstr(13) = c(1)
@@ -397,10 +397,8 @@ Partial Friend Class frmHome
 6:				intABL = 65535 - Val(txtValue(5).Text)
 				strAB = Microsoft.VisualBasic.Right("000" & Hex(intABL), 4)
 				For intCount = 1 To 4
-					Dim temp1 As String
 					strT(intCount) = Mid(strAB, intCount, 1)
-					temp1 = strT(intCount)
-					Select Case temp1
+					Select Case strT(intCount)
 						Case "0"
 							intT(intCount) = 0
 						Case "1"
@@ -474,11 +472,11 @@ Partial Friend Class frmHome
 				' An entry of 0 (top) to 100 (bottom) is sent as 255 down to 155. Anything else,
 				' and text that is not a number, goes to label 9.
 				If intCount >= 0 And intCount < 101 Then
-					variable = 255 - intCount
+					invValue = 255 - intCount
 				Else : GoTo 9
 				End If
-				cs = Hex(1892 + variable + total)
-				If optGroup.Checked = True Then cs = Hex(2273 + variable + Totalg)
+				cs = Hex(1892 + invValue + total)
+				If optGroup.Checked = True Then cs = Hex(2273 + invValue + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid(cs, intCount, 1)
 				Next 
@@ -494,7 +492,7 @@ Partial Friend Class frmHome
 				hexstr(7) = t(2)
 				hexstr(8) = t(3)
 				hexstr(9) = &HFB
-				hexstr(10) = variable
+				hexstr(10) = invValue
 				hexstr(11) = &HFF
 				hexstr(12) = &HFF
 				hexstr(13) = c(1)
@@ -505,30 +503,30 @@ Partial Friend Class frmHome
 				DISABLE()
 				Exit Sub
 			Case 9 'setting
-				KK = txtValue(7).Text
+				strPreset = txtValue(7).Text
 				errFlag = 0
 				' A single digit "1" to "9" and the two-digit "10" to "16" both map to 255 minus
 				' the number. For example, "1" gives &HFE and "16" gives &HEF (239).
 				If Len(txtValue(7).Text) = 1 Then
-					Select Case KK
+					Select Case strPreset
 						Case "1"
-							startvalue = &HFE
+							intPresetCode = &HFE
 						Case "2"
-							startvalue = &HFD
+							intPresetCode = &HFD
 						Case "3"
-							startvalue = &HFC
+							intPresetCode = &HFC
 						Case "4"
-							startvalue = &HFB
+							intPresetCode = &HFB
 						Case "5"
-							startvalue = &HFA
+							intPresetCode = &HFA
 						Case "6"
-							startvalue = &HF9
+							intPresetCode = &HF9
 						Case "7"
-							startvalue = &HF8
+							intPresetCode = &HF8
 						Case "8"
-							startvalue = &HF7
+							intPresetCode = &HF7
 						Case "9"
-							startvalue = &HF6
+							intPresetCode = &HF6
 						Case Else
 							Beep()
 							Beep()
@@ -537,22 +535,22 @@ Partial Friend Class frmHome
 							Exit Sub
 					End Select
 				Else
-					KK = Mid(txtValue(7).Text, 2, 1)
-					Select Case KK
+					strPreset = Mid(txtValue(7).Text, 2, 1)
+					Select Case strPreset
 						Case "0"
-							startvalue = &HF5 'F5 = 245
+							intPresetCode = &HF5 'F5 = 245
 						Case "1"
-							startvalue = &HF4
+							intPresetCode = &HF4
 						Case "2"
-							startvalue = &HF3
+							intPresetCode = &HF3
 						Case "3"
-							startvalue = &HF2
+							intPresetCode = &HF2
 						Case "4"
-							startvalue = &HF1
+							intPresetCode = &HF1
 						Case "5"
-							startvalue = &HF0
+							intPresetCode = &HF0
 						Case "6"
-							startvalue = &HEF
+							intPresetCode = &HEF
 						Case Else
 							Beep()
 							Beep()
@@ -568,8 +566,8 @@ Partial Friend Class frmHome
 						errFlag = 1
 					End If
 				End If
-				cs = Hex(1894 + startvalue + total)
-				If optGroup.Checked = True Then cs = Hex(2275 + startvalue + Totalg)
+				cs = Hex(1894 + intPresetCode + total)
+				If optGroup.Checked = True Then cs = Hex(2275 + intPresetCode + Totalg)
 				For intCount = 1 To Len(cs)
 					b(intCount) = Mid(cs, intCount, 1)
 				Next 
@@ -586,7 +584,7 @@ Partial Friend Class frmHome
 					hexstr(7) = t(2)
 					hexstr(8) = t(3)
 					hexstr(9) = &HFD
-					hexstr(10) = startvalue
+					hexstr(10) = intPresetCode
 					hexstr(11) = &HFF
 					hexstr(12) = &HFF
 					hexstr(13) = c(1)
