@@ -28,8 +28,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        Dim root() As Byte = {&H4F, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        Dim OutBuffer() As Byte = {&H4F, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
 
         Wait()
         Wait()
@@ -54,8 +54,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        root = {&H4C, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        OutBuffer = {&H4C, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
 
         Wait()
         Wait()
@@ -79,8 +79,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        root = {&H4B, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        OutBuffer = {&H4B, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -100,8 +100,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        root = {&H4A, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        OutBuffer = {&H4A, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
 
         Wait()
         Wait()
@@ -120,8 +120,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        root = {&H49, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        OutBuffer = {&H49, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -140,8 +140,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        root = {&H4E, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        OutBuffer = {&H4E, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -161,8 +161,8 @@ Partial Friend Class frmHOME
         Next intCount
         Call checkSum()
 
-        root = {&H4D, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(root, 0, 11)
+        OutBuffer = {&H4D, &HF4, &HF8, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -192,7 +192,7 @@ cmd_err:
         Cursor = Cursors.WaitCursor
         lblError.Text = ""
 
-        On Error GoTo sql_err
+        On Error GoTo slp_err
         ' A group frame takes its address from v(1) to v(3) and sets t to FF FF FF; a single motor
         ' uses 80 80 80 with t as last set.
         If optGroup.Checked = True Then
@@ -208,7 +208,7 @@ cmd_err:
             intAL = &H80
         End If
         ' Position, percentage and intermediate values go out as 255 minus the entry, so 0 sends
-        ' FF and 40 sends D7; non-numeric text goes to sql_err.
+        ' FF and 40 sends D7; non-numeric text goes to slp_err.
         Dim pos As Short = 255 - txtLPOS.Text
 
         ' With no option checked, k and l stay 0.
@@ -227,14 +227,14 @@ cmd_err:
         If optPCT.Checked = True Then
             If txtLPCT.Text < 0 Or txtLPCT.Text > 100 Then
                 txtLPCT.Text = "***"
-                GoTo sql_err
+                GoTo slp_err
             End If
             l = 255 - txtLPCT.Text : k = &HF8
         End If
         If optIP.Checked = True Then
             If txtLOIP.Text < 0 Or txtLOIP.Text > 16 Then
                 txtLOIP.Text = "***"
-                GoTo sql_err
+                GoTo slp_err
             End If
             l = 255 - txtLOIP.Text : k = &HFB
         End If
@@ -253,9 +253,9 @@ cmd_err:
             b(intCount) = Mid$(cs, intCount, 1)
         Next intCount
         Call checkSum()
-        ' intAH, intAM and intAL must fit a byte, or the conversion fails into sql_err.
-        Dim root() As Byte = {&HF9, &HEF, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), k, l, &HFF, pos, &HFF, c(1), c(2)}
-        SerialPort1.Write(root, 0, 16)
+        ' intAH, intAM and intAL must fit a byte, or the conversion fails into slp_err.
+        Dim OutBuffer() As Byte = {&HF9, &HEF, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), k, l, &HFF, pos, &HFF, c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 16)
 
         Wait()
         Wait()
@@ -267,7 +267,7 @@ cmd_err:
 
         On Error GoTo 0
         Exit Sub
-sql_err:
+slp_err:
         Beep()
         Beep()
         Cursor = Cursors.Default

@@ -4,16 +4,16 @@ Imports System.IO.Ports
 Partial Friend Class frmHOME
 	Inherits System.Windows.Forms.Form
     Private Sub txtEIP_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtEIP.TextChanged
-        On Error GoTo EXIS7
+        On Error GoTo Failure
         ' Comparing Text with a number converts the text, and text that is not a number raises an
-        ' error that jumps to EXIS7. Writing "**" raises TextChanged again, and that "**" fails to
+        ' error that jumps to Failure. Writing "**" raises TextChanged again, and that "**" fails to
         ' convert, so an out-of-range entry ends as "1" after two beeps.
         If txtEIP.Text < 1 Or txtEIP.Text > 16 Then
             Beep()
             txtEIP.Text = "**"
         End If
         Exit Sub
-EXIS7: Beep()
+Failure: Beep()
         txtEIP.Text = "1"
     End Sub
     
@@ -21,20 +21,20 @@ EXIS7: Beep()
     ''' This is the same check as txtEIP: it accepts 1 to 16, and anything else ends as "1".
     ''' </summary>
     Private Sub txtDIP_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDIP.TextChanged
-        On Error GoTo EXIS7
+        On Error GoTo Failure
         If txtDIP.Text < 1 Or txtDIP.Text > 16 Then
             Beep()
             txtDIP.Text = "**"
         End If
         Exit Sub
-EXIS7: Beep()
+Failure: Beep()
         txtDIP.Text = "1"
     End Sub
     
     Private Sub cmdUN_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdUN.Click
         Dim cksum As Short
-        Dim m As Short
-        Dim cmdV1() As Byte
+        Dim intLockByte As Short
+        Dim OutBuffer() As Byte
         ' This is cleared first so that a stale "Error" cannot trigger the ST30 fallback below.
         lblELo.Text = ""
         SerialPort1.DiscardInBuffer()
@@ -57,12 +57,12 @@ EXIS7: Beep()
             intAM = 128
             intAL = 128
         End If
-        m = 255 - txtLock.Text
+        intLockByte = 255 - txtLock.Text
         ' For example, total 0 and lock 1 give 1369 + 254 = 1623, so cs = "657". Each hex digit
         ' goes into b, starting at index 1, before checkSum() runs.
-        cs = Hex$(1369 + total + m)
+        cs = Hex$(1369 + total + intLockByte)
         If optGroup.Checked = True Then
-            cs = Hex$(985 + m + cksum)
+            cs = Hex$(985 + intLockByte + cksum)
         End If
         intCount = 1
         Do While intCount <= Len(cs)
@@ -72,16 +72,16 @@ EXIS7: Beep()
         checkSum()
         ' The byte count passed to Write must match the array length: 13 here, 14 for the second
         ' frame.
-        cmdV1 = New Byte() {&HE9, &HF2, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), 255, m, c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 13)
+        OutBuffer = New Byte() {&HE9, &HF2, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), 255, intLockByte, c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 13)
         lblError.Text = ""
         Wait()
         Wait()
         Wait()
         Wait()
-        cs = Hex$(1294 + total + m)
+        cs = Hex$(1294 + total + intLockByte)
         If optGroup.Checked = True Then
-            cs = Hex$(910 + m + cksum)
+            cs = Hex$(910 + intLockByte + cksum)
         End If
         intCount = 1
         Do While intCount <= Len(cs)
@@ -89,8 +89,8 @@ EXIS7: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&HA4, &HF1, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), &HFA, &H0, m, c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 14)
+        OutBuffer = New Byte() {&HA4, &HF1, &HFF, intAH, intAM, intAL, t(1), t(2), t(3), &HFA, &H0, intLockByte, c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 14)
         lblError.Text = ""
         Wait()
         Wait()
@@ -114,7 +114,7 @@ EXIS7: Beep()
     End Sub
     
     Private Sub txtLock_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtLock.TextChanged
-        On Error GoTo EXIS90
+        On Error GoTo Failure
         ' An empty entry or one to three spaces counts as lock 1. Assigning 1 reruns this handler,
         ' which then accepts it.
         If txtLock.Text = "" Then
@@ -129,23 +129,23 @@ EXIS7: Beep()
         If txtLock.Text = "   " Then
             txtLock.Text = 1
         End If
-        ' The accepted range is 0 to 255, so that m = 255 - lock in cmdUN stays a byte value.
-        ' Anything else, including non-numeric text, falls through into EXIS90 and becomes "1".
+        ' The accepted range is 0 to 255, so that intLockByte = 255 - lock in cmdUN stays a byte value.
+        ' Anything else, including non-numeric text, falls through into Failure and becomes "1".
         If txtLock.Text = 0 Then
             Exit Sub
         End If
         If txtLock.Text > 0 And txtLock.Text < 256 Then
             Exit Sub
         End If
-EXIS90: Beep()
+Failure: Beep()
         txtLock.Text = "1"
     End Sub
     
     Private Sub cmdST50_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdST50.Click
         Dim m As Short
-        Dim cmdV1() As Byte
+        Dim OutBuffer() As Byte
         Cursor = System.Windows.Forms.Cursors.WaitCursor
-        On Error GoTo EXIS99
+        On Error GoTo Failure
         ' Fields 7 to 15 start as "***", so any field not reached before a failure stays marked.
         For m = 7 To 15
             txtGroupAddr(m).Text = "***"
@@ -161,13 +161,13 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H4F, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H4F, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
         Wait()
-        ' ReadTimeout is in milliseconds. A timeout raises an error that goes to EXIS99 and skips
+        ' ReadTimeout is in milliseconds. A timeout raises an error that goes to Failure and skips
         ' every later request.
         SerialPort1.ReadTimeout = 200
         ReadReply(15)
@@ -189,8 +189,8 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H4E, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H4E, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -212,8 +212,8 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H4D, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H4D, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -237,8 +237,8 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H4C, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H4C, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -260,8 +260,8 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H4B, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H4B, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -280,8 +280,8 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H4A, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H4A, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -299,8 +299,8 @@ EXIS90: Beep()
             intCount = intCount + 1
         Loop
         checkSum()
-        cmdV1 = New Byte() {&H49, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
-        SerialPort1.Write(cmdV1, 0, 11)
+        OutBuffer = New Byte() {&H49, &HF4, &HF7, &H80, &H80, &H80, t(1), t(2), t(3), c(1), c(2)}
+        SerialPort1.Write(OutBuffer, 0, 11)
         Wait()
         Wait()
         Wait()
@@ -313,7 +313,7 @@ EXIS90: Beep()
         txtGroupAddr(15).Text = 65535 - limith - limitl
         Cursor = System.Windows.Forms.Cursors.Default
         Exit Sub
-EXIS99: Beep()
+Failure: Beep()
         Beep()
         Cursor = System.Windows.Forms.Cursors.Default
     End Sub

@@ -622,11 +622,11 @@ Handler:
     End Sub
 
     Private Sub txtEIP_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtEIP.TextChanged
-        On Error GoTo Handler
+        On Error GoTo Failure
         ' Same rule as txtP: text that is out of range or not a number ends as "1".
         If txtEIP.Text < 1 Or txtEIP.Text > 16 Then Beep() : txtEIP.Text = "**"
         Exit Sub
-Handler:
+Failure:
         Beep()
         txtEIP.Text = "1"
     End Sub

@@ -29,14 +29,12 @@ Failure:
         Cursor = System.Windows.Forms.Cursors.WaitCursor
         lblError.Text = ""
 
-        Dim tInt As Short
-        Dim z As Short
+        Dim intLockByte As Short
+        Dim cksum As Short
 
-        Dim address1 As Boolean
-        address1 = optGroup.Checked
         ' Group mode sends to the addresses in v(1..3) with all t bytes at 255. Single-motor mode
         ' uses 128 for each address byte.
-        If address1 = True Then
+        If optGroup.Checked = True Then
             'Prepare the Bytes for the 3 Addreses to be used
             intAH = v(1)
             intAM = v(2)
@@ -46,9 +44,9 @@ Failure:
             t(2) = 255
             t(3) = 255
 
-            ' z is the sum of frame bytes 3 to 8, where 765 = 3*255 for t(1..3). For example,
-            ' v(1..3) = 1, 2, 3 gives z = 771. In single-motor mode z stays 0 and is not used.
-            z = intAH + intAM + intAL + (765)
+            ' cksum is the sum of frame bytes 3 to 8, where 765 = 3*255 for t(1..3). For example,
+            ' v(1..3) = 1, 2, 3 gives cksum = 771. In single-motor mode cksum stays 0 and is not used.
+            cksum = intAH + intAM + intAL + (765)
         Else
             intAH = 128
             intAM = 128
@@ -56,16 +54,16 @@ Failure:
         End If
 
         'Add limits to total before femving to send
-        tInt = 255 - txtLock.Text
+        intLockByte = 255 - txtLock.Text
         ' The checksum value is the plain sum of frame bytes 0 to 10: 1369 = 233 + 242 + 255 +
         ' 3*128 + 255. The sum is only right if total equals t(1) + t(2) + t(3). If a header byte
         ' changes, this constant must change by the same amount.
-        cs = Hex(1369 + total + tInt)
+        cs = Hex(1369 + total + intLockByte)
 
 
-        ' Group base 985 = 233 + 242 + 255 + 255. The addresses and t bytes come in through z
+        ' Group base 985 = 233 + 242 + 255 + 255. The addresses and t bytes come in through cksum
         ' instead of 128s and total.
-        If optGroup.Checked = True Then cs = Hex(985 + tInt + z)
+        If optGroup.Checked = True Then cs = Hex(985 + intLockByte + cksum)
 
         ' One hex digit goes into each element, starting at b(1). checkSum is called only after b
         ' is filled.
@@ -77,7 +75,7 @@ Failure:
         Dim Data(12) As Byte
         ' This is a 13-byte frame: header, &HFF, three address bytes, three t bytes, &HFF,
         ' inverted lock, then the two checksum bytes from checkSum.
-        Data(0) = 233 : Data(1) = 242 : Data(2) = &HFF : Data(3) = intAH : Data(4) = intAM : Data(5) = intAL : Data(6) = t(1) : Data(7) = t(2) : Data(8) = t(3) : Data(9) = &HFF : Data(10) = tInt : Data(11) = c(1) : Data(12) = c(2)
+        Data(0) = 233 : Data(1) = 242 : Data(2) = &HFF : Data(3) = intAH : Data(4) = intAM : Data(5) = intAL : Data(6) = t(1) : Data(7) = t(2) : Data(8) = t(3) : Data(9) = &HFF : Data(10) = intLockByte : Data(11) = c(1) : Data(12) = c(2)
         SerialPort1.Write(Data, 0, 13)
         lblError.Text = ""
         Wait()
@@ -87,9 +85,9 @@ Failure:
 
         ' 1294 = 164 + 241 + 255 + 3*128 + 250 + 0, the fixed bytes of the second frame. It sits
         ' 75 below 1369 because its header and marker bytes differ.
-        cs = Hex(1294 + total + tInt)
+        cs = Hex(1294 + total + intLockByte)
         ' 910 = 164 + 241 + 255 + 250, the group form of the second frame.
-        If optGroup.Checked = True Then cs = Hex(910 + tInt + z)
+        If optGroup.Checked = True Then cs = Hex(910 + intLockByte + cksum)
         For intCount = 1 To Len(cs)
             b(intCount) = Mid(cs, intCount, 1)
         Next intCount
@@ -98,7 +96,7 @@ Failure:
         Dim Data1(13) As Byte
         ' The second frame is 14 bytes. It has &HFA at byte 9 and an extra 0 before the lock, and
         ' both of those are counted in the 1294 base.
-        Data1(0) = &HA4 : Data1(1) = &HF1 : Data1(2) = &HFF : Data1(3) = intAH : Data1(4) = intAM : Data1(5) = intAL : Data1(6) = t(1) : Data1(7) = t(2) : Data1(8) = t(3) : Data1(9) = &HFA : Data1(10) = 0 : Data1(11) = tInt : Data1(12) = c(1) : Data1(13) = c(2)
+        Data1(0) = &HA4 : Data1(1) = &HF1 : Data1(2) = &HFF : Data1(3) = intAH : Data1(4) = intAM : Data1(5) = intAL : Data1(6) = t(1) : Data1(7) = t(2) : Data1(8) = t(3) : Data1(9) = &HFA : Data1(10) = 0 : Data1(11) = intLockByte : Data1(12) = c(1) : Data1(13) = c(2)
         SerialPort1.Write(Data1, 0, 14)
         lblError.Text = ""
         Wait()
