@@ -6,10 +6,9 @@ Partial Friend Class frmHOME
 	
 	Private Sub cmdIPP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdIPP.Click
 		
-		Dim intCSH As Short
+		Dim intIPByte As Short
 		Dim Value As Double
 		Dim Results As String
-		Dim intLen As Short
 		Dim OutBuffer() As Byte
 		
         Me.Cursor = Cursors.WaitCursor
@@ -31,7 +30,7 @@ Partial Friend Class frmHOME
 		' 255.
 		Value = Val(txtIPC.Text)
 		Value = 255 - Value
-		intCSH = Value
+		intIPByte = Value
 		
 		Value = Val(txtPulseCount.Item(0).Text)
 		' 65535 - value is the 16-bit ones' complement of the count. For example, 1000 pulses
@@ -87,15 +86,14 @@ Partial Friend Class frmHOME
 		
 		' 1367 is the sum of the fixed bytes 234 + 240 + 255 + 254 = 983 plus 3 × 128 for the
 		' single address. Changing any fixed byte in this frame means changing this constant too.
-		cs = Hex(1367 + intCSH + ipHb + ipLb + total)
+		cs = Hex(1367 + intIPByte + ipHb + ipLb + total)
 		If optGroup.Checked = True Then
 			' 1748 = 983 + 3 × 255 for the t bytes. The v address enters through Totalg.
-			cs = Hex(1748 + intCSH + ipHb + ipLb + Totalg)
+			cs = Hex(1748 + intIPByte + ipHb + ipLb + Totalg)
 		End If
 		
 		' The hex text of the sum is split into b, one digit per entry, before checkSum is called.
-		intLen = Len(cs)
-		For intCount = 1 To intLen
+		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount
 		
@@ -112,7 +110,7 @@ Partial Friend Class frmHOME
 		OutBuffer(7) = t(2)
 		OutBuffer(8) = t(3)
 		OutBuffer(9) = 254
-		OutBuffer(10) = intCSH
+		OutBuffer(10) = intIPByte
         ' The two-byte count goes low byte first. The same order is used by cmdJD, cmdJU and
         ' cmdNIP.
         OutBuffer(11) = ipLb
@@ -129,7 +127,6 @@ Partial Friend Class frmHOME
 	End Sub
 	
 	Private Sub cmdRR_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRR.Click
-		Dim intLen As Short
 		Dim OutBuffer() As Byte
 		
 		If optGroup.Checked = True Then
@@ -151,8 +148,7 @@ Partial Friend Class frmHOME
 			cs = Hex(1754 + Totalg)
 		End If
 		
-		intLen = Len(cs)
-		For intCount = 1 To intLen
+		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount
 		
@@ -184,7 +180,6 @@ Partial Friend Class frmHOME
 	''' </summary>
 	Private Sub cmdIPT_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdIPT.Click
 		Dim Value As Double
-		Dim intLen As Short
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -216,8 +211,7 @@ Partial Friend Class frmHOME
 			cs = Hex(2001 + ipHb + ipLb + Totalg)
 		End If
 		
-		intLen = Len(cs)
-		For intCount = 1 To intLen
+		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount
 		
@@ -253,7 +247,6 @@ Partial Friend Class frmHOME
 	Private Sub cmdJD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJD.Click
 		Dim Value As Double
 		Dim Results As String
-		Dim intLen As Short
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -324,8 +317,7 @@ Partial Friend Class frmHOME
 			cs = Hex(2003 + ipHb + ipLb + Totalg)
 		End If
 		
-		intLen = Len(cs)
-		For intCount = 1 To intLen
+		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount
 		
@@ -360,7 +352,6 @@ Partial Friend Class frmHOME
 	Private Sub cmdJU_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJU.Click
 		Dim Value As Double
 		Dim Results As String
-		Dim intLen As Short
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -432,8 +423,7 @@ Partial Friend Class frmHOME
 			cs = Hex(2002 + ipHb + ipLb + Totalg)
 		End If
 		
-		intLen = Len(cs)
-		For intCount = 1 To intLen
+		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount
 		
@@ -466,7 +456,6 @@ Partial Friend Class frmHOME
 	Private Sub cmdNIP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNIP.Click
 		Dim Value As Double
 		Dim Results As String
-		Dim intLen As Short
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -538,8 +527,7 @@ Partial Friend Class frmHOME
 			cs = Hex(2000 + ipHb + ipLb + Totalg)
 		End If
 		
-		intLen = Len(cs)
-		For intCount = 1 To intLen
+		For intCount = 1 To Len(cs)
 			b(intCount) = Mid(cs, intCount, 1)
 		Next intCount
 		

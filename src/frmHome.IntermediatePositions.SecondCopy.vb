@@ -4,7 +4,7 @@ Partial Class frmHome
 	
 	Private Sub cmdIPP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdIPP.Click
 		Dim f As Double
-		Dim j As Short
+		Dim intIPByte As Short
 		Dim g As String
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		' Group mode addresses by v(1..3) with all t bytes set to 255. Single mode uses 128 for
@@ -25,7 +25,7 @@ Partial Class frmHome
 		' This byte is sent as 255 minus the entry, so the entry must be 0 to 255 or CByte
 		' overflows.
 		f = 255 - f
-		j = f
+		intIPByte = f
 		f = Val(txtPulseCount(0).Text)
 		' Values are sent as 65535 minus the entry. For 100 pulses this gives 65435, Hex "FF9B",
 		' so ipHb is 255 and ipLb is 155. An empty box reads as 0 and gives FF FF.
@@ -84,9 +84,9 @@ Partial Class frmHome
 		' 234+240+255+254+384. The group constant 1748 replaces the 384 with 765, the three 255 t
 		' bytes sent in group mode. Changing any fixed frame byte means moving both constants by
 		' the same amount.
-		cs = Hex(1367 + j + ipHb + ipLb + total)
+		cs = Hex(1367 + intIPByte + ipHb + ipLb + total)
 		If optGroup.Checked Then
-			cs = Hex(1748 + j + ipHb + ipLb + Totalg)
+			cs = Hex(1748 + intIPByte + ipHb + ipLb + Totalg)
 		End If
 		' Each hex digit of the sum goes into b() from index 1 before checkSum() runs. c(1) and
 		' c(2) are then sent as the frame's last two bytes.
@@ -107,7 +107,7 @@ Partial Class frmHome
 		oByte(7) = CByte(t(2))
 		oByte(8) = CByte(t(3))
 		oByte(9) = &HFE
-		oByte(10) = CByte(j)
+		oByte(10) = CByte(intIPByte)
 		' The low byte is sent before the high byte.
 		oByte(11) = CByte(ipLb)
 		oByte(12) = CByte(ipHb)
