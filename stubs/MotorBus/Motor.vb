@@ -170,8 +170,7 @@ Public Class Motor
 
   ' The reply to query f, computed from the state; desc says what it reports.
   Public Function Answer(ByVal f As Byte(), ByRef desc As String) As Byte()
-    Dim n As Integer = ReplyLength(f)
-    Dim r As Byte() = NewReply(f(0), n, f(2))
+    Dim r As Byte() = NewReply(f(0), ReplyLength(f), f(2))
     Dim k As Integer
     Queries += 1
     Select Case f(0)

@@ -127,8 +127,7 @@ Module MotorBus
     Do
       Try
         If Not File.Exists(BusPath) Then Throw New FileNotFoundException("no such file")
-        Dim stty As Process = Process.Start(New ProcessStartInfo("stty", "-F " & BusPath & " raw -echo") With {.UseShellExecute = False})
-        stty.WaitForExit()
+        Process.Start(New ProcessStartInfo("stty", "-F " & BusPath & " raw -echo") With {.UseShellExecute = False}).WaitForExit()
         Bus = New FileStream(BusPath, FileMode.Open, FileAccess.ReadWrite, FileShare.ReadWrite, 1)
         Log("listening on " & BusPath)
         Return

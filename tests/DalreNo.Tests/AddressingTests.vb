@@ -3,7 +3,7 @@
 Imports System.IO
 
 Public Class AddressingTests
-    Private Const First As String = "A9CBED:1000:KITCHEN"
+    Private Const First As String = Motor
     Private Const Second As String = "FEDCBA:2000:HALL"
 
     <Fact>

@@ -5,7 +5,7 @@ Imports System.Text.RegularExpressions
 Public Class LabelLockTests
     <Fact>
     Public Sub LabelSetOnOneMotorReadsBackFromItAndNotFromTheOther()
-        Using rig As New Rig("A9CBED:1000:KITCHEN", "FEDCBA:2000:HALL")
+        Using rig As New Rig(Motor, "FEDCBA:2000:HALL")
             Dim f = rig.Show()
             rig.SelectSingle("123456")
             f.txtMotorlabel.Text = "ROOF WEST"

@@ -32,7 +32,7 @@ Public Class MovementTests
 
     <Fact>
     Public Sub EachMovementButtonMovesTheMotorAndTheReadBackShowsWhereItStopped()
-        Using rig As New Rig("A9CBED:1000:KITCHEN")
+        Using rig As New Rig(Motor)
             Dim f = rig.Show()
             rig.SelectSingle("123456")
             StoreIP(rig, 12, 60)

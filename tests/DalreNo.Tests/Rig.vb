@@ -69,11 +69,10 @@ Friend Class Rig
     Private Sub answerer_Tick(sender As Object, e As EventArgs) Handles answerer.Tick
         For Each box As Form In New List(Of Form)(Application.OpenForms.Cast(Of Form)())
             If box Is Form OrElse Not box.Modal OrElse answers.Count = 0 Then Continue For
-            Dim reply As String = answers.Dequeue()
-            Dim parts() As String = reply.Split("|"c)
+            Dim parts() As String = answers.Dequeue().Split("|"c)
             ' Mono's message box paints its text (no Label): take it from the box's own field.
-            Dim text As Reflection.FieldInfo = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            If text IsNot Nothing Then Prompts.Add(CStr(text.GetValue(box)))
+            Dim textField As Reflection.FieldInfo = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If textField IsNot Nothing Then Prompts.Add(CStr(textField.GetValue(box)))
             For Each c As Control In box.Controls
                 If TypeOf c Is Label Then Prompts.Add(c.Text)
                 If TypeOf c Is TextBox AndAlso parts.Length > 1 Then c.Text = parts(0)
@@ -128,8 +127,7 @@ Friend Class Rig
     End Sub
 
     Private Shared Function Launch(file As String, args As String, log As Text.StringBuilder) As Process
-        Dim info As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardError = log IsNot Nothing}
-        Dim p As Process = Process.Start(info)
+        Dim p As Process = Process.Start(New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardError = log IsNot Nothing})
         If log IsNot Nothing Then
             AddHandler p.ErrorDataReceived, Sub(s, e)
                                                 SyncLock log
