@@ -8,7 +8,7 @@ Partial Friend Class frmHOME
 		
 		Dim intIPByte As Short
 		Dim Value As Double
-		Dim Results As String
+		Dim strHex As String
 		Dim OutBuffer() As Byte
 		
         Me.Cursor = Cursors.WaitCursor
@@ -41,38 +41,38 @@ Partial Friend Class frmHOME
 		' The hex text is padded to four digits, so counts above 61439 (below 1000 hex once
 		' inverted) set every intIPa entry too.
 		For intCount = 1 To 4
-			Results = Mid(cs, intCount, 1)
-			If Results = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf Results = "E" Then 
+			ElseIf strHex = "E" Then 
 				intIPa(intCount) = 14
-			ElseIf Results = "D" Then 
+			ElseIf strHex = "D" Then 
 				intIPa(intCount) = 13
-			ElseIf Results = "C" Then 
+			ElseIf strHex = "C" Then 
 				intIPa(intCount) = 12
-			ElseIf Results = "B" Then 
+			ElseIf strHex = "B" Then 
 				intIPa(intCount) = 11
-			ElseIf Results = "A" Then 
+			ElseIf strHex = "A" Then 
 				intIPa(intCount) = 10
-			ElseIf Results = "9" Then 
+			ElseIf strHex = "9" Then 
 				intIPa(intCount) = 9
-			ElseIf Results = "8" Then 
+			ElseIf strHex = "8" Then 
 				intIPa(intCount) = 8
-			ElseIf Results = "7" Then 
+			ElseIf strHex = "7" Then 
 				intIPa(intCount) = 7
-			ElseIf Results = "6" Then 
+			ElseIf strHex = "6" Then 
 				intIPa(intCount) = 6
-			ElseIf Results = "5" Then 
+			ElseIf strHex = "5" Then 
 				intIPa(intCount) = 5
-			ElseIf Results = "4" Then 
+			ElseIf strHex = "4" Then 
 				intIPa(intCount) = 4
-			ElseIf Results = "3" Then 
+			ElseIf strHex = "3" Then 
 				intIPa(intCount) = 3
-			ElseIf Results = "2" Then 
+			ElseIf strHex = "2" Then 
 				intIPa(intCount) = 2
-			ElseIf Results = "1" Then 
+			ElseIf strHex = "1" Then 
 				intIPa(intCount) = 1
-			ElseIf Results = "0" Then 
+			ElseIf strHex = "0" Then 
 				intIPa(intCount) = 0
 			Else
 			End If
@@ -246,7 +246,7 @@ Partial Friend Class frmHOME
 	
 	Private Sub cmdJD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJD.Click
 		Dim Value As Double
-		Dim Results As String
+		Dim strHex As String
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -267,38 +267,38 @@ Partial Friend Class frmHOME
 		cs = VB.Right("000" & Hex(Value), 4)
 		
 		For intCount = 1 To 4
-			Results = Mid(cs, intCount, 1)
-			If Results = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf Results = "E" Then 
+			ElseIf strHex = "E" Then 
 				intIPa(intCount) = 14
-			ElseIf Results = "D" Then 
+			ElseIf strHex = "D" Then 
 				intIPa(intCount) = 13
-			ElseIf Results = "C" Then 
+			ElseIf strHex = "C" Then 
 				intIPa(intCount) = 12
-			ElseIf Results = "B" Then 
+			ElseIf strHex = "B" Then 
 				intIPa(intCount) = 11
-			ElseIf Results = "A" Then 
+			ElseIf strHex = "A" Then 
 				intIPa(intCount) = 10
-			ElseIf Results = "9" Then 
+			ElseIf strHex = "9" Then 
 				intIPa(intCount) = 9
-			ElseIf Results = "8" Then 
+			ElseIf strHex = "8" Then 
 				intIPa(intCount) = 8
-			ElseIf Results = "7" Then 
+			ElseIf strHex = "7" Then 
 				intIPa(intCount) = 7
-			ElseIf Results = "6" Then 
+			ElseIf strHex = "6" Then 
 				intIPa(intCount) = 6
-			ElseIf Results = "5" Then 
+			ElseIf strHex = "5" Then 
 				intIPa(intCount) = 5
-			ElseIf Results = "4" Then 
+			ElseIf strHex = "4" Then 
 				intIPa(intCount) = 4
-			ElseIf Results = "3" Then 
+			ElseIf strHex = "3" Then 
 				intIPa(intCount) = 3
-			ElseIf Results = "2" Then 
+			ElseIf strHex = "2" Then 
 				intIPa(intCount) = 2
-			ElseIf Results = "1" Then 
+			ElseIf strHex = "1" Then 
 				intIPa(intCount) = 1
-			ElseIf Results = "0" Then 
+			ElseIf strHex = "0" Then 
 				intIPa(intCount) = 0
 			Else
 			End If
@@ -351,7 +351,7 @@ Partial Friend Class frmHOME
 	
 	Private Sub cmdJU_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJU.Click
 		Dim Value As Double
-		Dim Results As String
+		Dim strHex As String
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -373,38 +373,38 @@ Partial Friend Class frmHOME
 		cs = VB.Right("000" & Hex(Value), 4)
 		
 		For intCount = 1 To 4
-			Results = Mid(cs, intCount, 1)
-			If Results = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf Results = "E" Then 
+			ElseIf strHex = "E" Then 
 				intIPa(intCount) = 14
-			ElseIf Results = "D" Then 
+			ElseIf strHex = "D" Then 
 				intIPa(intCount) = 13
-			ElseIf Results = "C" Then 
+			ElseIf strHex = "C" Then 
 				intIPa(intCount) = 12
-			ElseIf Results = "B" Then 
+			ElseIf strHex = "B" Then 
 				intIPa(intCount) = 11
-			ElseIf Results = "A" Then 
+			ElseIf strHex = "A" Then 
 				intIPa(intCount) = 10
-			ElseIf Results = "9" Then 
+			ElseIf strHex = "9" Then 
 				intIPa(intCount) = 9
-			ElseIf Results = "8" Then 
+			ElseIf strHex = "8" Then 
 				intIPa(intCount) = 8
-			ElseIf Results = "7" Then 
+			ElseIf strHex = "7" Then 
 				intIPa(intCount) = 7
-			ElseIf Results = "6" Then 
+			ElseIf strHex = "6" Then 
 				intIPa(intCount) = 6
-			ElseIf Results = "5" Then 
+			ElseIf strHex = "5" Then 
 				intIPa(intCount) = 5
-			ElseIf Results = "4" Then 
+			ElseIf strHex = "4" Then 
 				intIPa(intCount) = 4
-			ElseIf Results = "3" Then 
+			ElseIf strHex = "3" Then 
 				intIPa(intCount) = 3
-			ElseIf Results = "2" Then 
+			ElseIf strHex = "2" Then 
 				intIPa(intCount) = 2
-			ElseIf Results = "1" Then 
+			ElseIf strHex = "1" Then 
 				intIPa(intCount) = 1
-			ElseIf Results = "0" Then 
+			ElseIf strHex = "0" Then 
 				intIPa(intCount) = 0
 			Else
 			End If
@@ -455,7 +455,7 @@ Partial Friend Class frmHOME
 	
 	Private Sub cmdNIP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNIP.Click
 		Dim Value As Double
-		Dim Results As String
+		Dim strHex As String
 		Dim OutBuffer() As Byte
 		
 		Me.Cursor = Cursors.WaitCursor
@@ -477,38 +477,38 @@ Partial Friend Class frmHOME
 		cs = VB.Right("000" & Hex(Value), 4)
 		
 		For intCount = 1 To 4
-			Results = Mid(cs, intCount, 1)
-			If Results = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf Results = "E" Then 
+			ElseIf strHex = "E" Then 
 				intIPa(intCount) = 14
-			ElseIf Results = "D" Then 
+			ElseIf strHex = "D" Then 
 				intIPa(intCount) = 13
-			ElseIf Results = "C" Then 
+			ElseIf strHex = "C" Then 
 				intIPa(intCount) = 12
-			ElseIf Results = "B" Then 
+			ElseIf strHex = "B" Then 
 				intIPa(intCount) = 11
-			ElseIf Results = "A" Then 
+			ElseIf strHex = "A" Then 
 				intIPa(intCount) = 10
-			ElseIf Results = "9" Then 
+			ElseIf strHex = "9" Then 
 				intIPa(intCount) = 9
-			ElseIf Results = "8" Then 
+			ElseIf strHex = "8" Then 
 				intIPa(intCount) = 8
-			ElseIf Results = "7" Then 
+			ElseIf strHex = "7" Then 
 				intIPa(intCount) = 7
-			ElseIf Results = "6" Then 
+			ElseIf strHex = "6" Then 
 				intIPa(intCount) = 6
-			ElseIf Results = "5" Then 
+			ElseIf strHex = "5" Then 
 				intIPa(intCount) = 5
-			ElseIf Results = "4" Then 
+			ElseIf strHex = "4" Then 
 				intIPa(intCount) = 4
-			ElseIf Results = "3" Then 
+			ElseIf strHex = "3" Then 
 				intIPa(intCount) = 3
-			ElseIf Results = "2" Then 
+			ElseIf strHex = "2" Then 
 				intIPa(intCount) = 2
-			ElseIf Results = "1" Then 
+			ElseIf strHex = "1" Then 
 				intIPa(intCount) = 1
-			ElseIf Results = "0" Then 
+			ElseIf strHex = "0" Then 
 				intIPa(intCount) = 0
 			Else
 			End If

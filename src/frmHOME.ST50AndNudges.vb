@@ -330,7 +330,7 @@ TIPPERR:
 	End Sub
 
 	Private Sub cmdNLD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLD.Click
-		Dim strDigit As String
+		Dim strHex As String
     Dim NLS As Double
     Dim NLF As Double
     ' In group mode the address comes from v() and t() is set to 255 in all three bytes. Single
@@ -357,8 +357,8 @@ TIPPERR:
     'usage: Hex(Expression)
 
     For intCount = 1 To 2
-      strDigit = VB.Mid(cs, intCount, 1)
-      Select Case strDigit
+      strHex = VB.Mid(cs, intCount, 1)
+      Select Case strHex
         Case "F"
           intIPa(intCount) = 15
         Case "E"
@@ -434,7 +434,7 @@ TIPPERR:
 	End Sub
 
   Private Sub cmdNLU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLU.Click
-    Dim strDigit As String
+    Dim strHex As String
     Dim NLS As Double
     Dim NLF As Double
     If optGroup.Checked Then
@@ -456,8 +456,8 @@ TIPPERR:
     'usage: Hex(Expression)
 
     For intCount = 1 To 2
-      strDigit = VB.Mid(cs, intCount, 1)
-      Select Case strDigit
+      strHex = VB.Mid(cs, intCount, 1)
+      Select Case strHex
         Case "F"
           intIPa(intCount) = 15
         Case "E"

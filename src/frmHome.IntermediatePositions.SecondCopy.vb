@@ -5,7 +5,7 @@ Partial Class frmHome
 	Private Sub cmdIPP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdIPP.Click
 		Dim f As Double
 		Dim intIPByte As Short
-		Dim g As String
+		Dim strHex As String
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		' Group mode addresses by v(1..3) with all t bytes set to 255. Single mode uses 128 for
 		' the three address bytes and sends t unchanged.
@@ -36,38 +36,38 @@ Partial Class frmHome
 		' Exactly four hex digits are read; the padding above keeps them in place for an entry
 		' above 61439.
 		Do While intCount <= 4
-			g = Mid(cs, intCount, 1)
-			If g = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf g = "E" Then
+			ElseIf strHex = "E" Then
 				intIPa(intCount) = 14
-			ElseIf g = "D" Then
+			ElseIf strHex = "D" Then
 				intIPa(intCount) = 13
-			ElseIf g = "C" Then
+			ElseIf strHex = "C" Then
 				intIPa(intCount) = 12
-			ElseIf g = "B" Then
+			ElseIf strHex = "B" Then
 				intIPa(intCount) = 11
-			ElseIf g = "A" Then
+			ElseIf strHex = "A" Then
 				intIPa(intCount) = 10
-			ElseIf g = "9" Then
+			ElseIf strHex = "9" Then
 				intIPa(intCount) = 9
-			ElseIf g = "8" Then
+			ElseIf strHex = "8" Then
 				intIPa(intCount) = 8
-			ElseIf g = "7" Then
+			ElseIf strHex = "7" Then
 				intIPa(intCount) = 7
-			ElseIf g = "6" Then
+			ElseIf strHex = "6" Then
 				intIPa(intCount) = 6
-			ElseIf g = "5" Then
+			ElseIf strHex = "5" Then
 				intIPa(intCount) = 5
-			ElseIf g = "4" Then
+			ElseIf strHex = "4" Then
 				intIPa(intCount) = 4
-			ElseIf g = "3" Then
+			ElseIf strHex = "3" Then
 				intIPa(intCount) = 3
-			ElseIf g = "2" Then
+			ElseIf strHex = "2" Then
 				intIPa(intCount) = 2
-			ElseIf g = "1" Then
+			ElseIf strHex = "1" Then
 				intIPa(intCount) = 1
-			ElseIf g = "0" Then
+			ElseIf strHex = "0" Then
 				intIPa(intCount) = 0
 			Else
 			End If
@@ -228,7 +228,7 @@ Partial Class frmHome
 	End Sub
 	Private Sub cmdJD_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJD.Click
 		Dim h1 As Double
-		Dim g As String
+		Dim strHex As String
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		If optGroup.Checked Then
@@ -250,38 +250,38 @@ Partial Class frmHome
 		intCount = 1
 		
 		Do While intCount <= 4
-			g = Mid(cs, intCount, 1)
-			If g = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf g = "E" Then
+			ElseIf strHex = "E" Then
 				intIPa(intCount) = 14
-			ElseIf g = "D" Then
+			ElseIf strHex = "D" Then
 				intIPa(intCount) = 13
-			ElseIf g = "C" Then
+			ElseIf strHex = "C" Then
 				intIPa(intCount) = 12
-			ElseIf g = "B" Then
+			ElseIf strHex = "B" Then
 				intIPa(intCount) = 11
-			ElseIf g = "A" Then
+			ElseIf strHex = "A" Then
 				intIPa(intCount) = 10
-			ElseIf g = "9" Then
+			ElseIf strHex = "9" Then
 				intIPa(intCount) = 9
-			ElseIf g = "8" Then
+			ElseIf strHex = "8" Then
 				intIPa(intCount) = 8
-			ElseIf g = "7" Then
+			ElseIf strHex = "7" Then
 				intIPa(intCount) = 7
-			ElseIf g = "6" Then
+			ElseIf strHex = "6" Then
 				intIPa(intCount) = 6
-			ElseIf g = "5" Then
+			ElseIf strHex = "5" Then
 				intIPa(intCount) = 5
-			ElseIf g = "4" Then
+			ElseIf strHex = "4" Then
 				intIPa(intCount) = 4
-			ElseIf g = "3" Then
+			ElseIf strHex = "3" Then
 				intIPa(intCount) = 3
-			ElseIf g = "2" Then
+			ElseIf strHex = "2" Then
 				intIPa(intCount) = 2
-			ElseIf g = "1" Then
+			ElseIf strHex = "1" Then
 				intIPa(intCount) = 1
-			ElseIf g = "0" Then
+			ElseIf strHex = "0" Then
 				intIPa(intCount) = 0
 			Else
 			End If
@@ -329,7 +329,7 @@ Partial Class frmHome
 	End Sub
 	Private Sub cmdJU_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdJU.Click
 		Dim h1 As Double
-		Dim g As String
+		Dim strHex As String
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		If optGroup.Checked Then
@@ -350,38 +350,38 @@ Partial Class frmHome
 		intCount = 1
 		
 		Do While intCount <= 4
-			g = Mid(cs, intCount, 1)
-			If g = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf g = "E" Then
+			ElseIf strHex = "E" Then
 				intIPa(intCount) = 14
-			ElseIf g = "D" Then
+			ElseIf strHex = "D" Then
 				intIPa(intCount) = 13
-			ElseIf g = "C" Then
+			ElseIf strHex = "C" Then
 				intIPa(intCount) = 12
-			ElseIf g = "B" Then
+			ElseIf strHex = "B" Then
 				intIPa(intCount) = 11
-			ElseIf g = "A" Then
+			ElseIf strHex = "A" Then
 				intIPa(intCount) = 10
-			ElseIf g = "9" Then
+			ElseIf strHex = "9" Then
 				intIPa(intCount) = 9
-			ElseIf g = "8" Then
+			ElseIf strHex = "8" Then
 				intIPa(intCount) = 8
-			ElseIf g = "7" Then
+			ElseIf strHex = "7" Then
 				intIPa(intCount) = 7
-			ElseIf g = "6" Then
+			ElseIf strHex = "6" Then
 				intIPa(intCount) = 6
-			ElseIf g = "5" Then
+			ElseIf strHex = "5" Then
 				intIPa(intCount) = 5
-			ElseIf g = "4" Then
+			ElseIf strHex = "4" Then
 				intIPa(intCount) = 4
-			ElseIf g = "3" Then
+			ElseIf strHex = "3" Then
 				intIPa(intCount) = 3
-			ElseIf g = "2" Then
+			ElseIf strHex = "2" Then
 				intIPa(intCount) = 2
-			ElseIf g = "1" Then
+			ElseIf strHex = "1" Then
 				intIPa(intCount) = 1
-			ElseIf g = "0" Then
+			ElseIf strHex = "0" Then
 				intIPa(intCount) = 0
 			Else
 			End If
@@ -426,7 +426,7 @@ Partial Class frmHome
 	End Sub
 	Private Sub cmdNIP_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdNIP.Click
 		Dim h1 As Double
-		Dim g As String
+		Dim strHex As String
 		
 		Me.Cursor = System.Windows.Forms.Cursors.WaitCursor
 		If optGroup.Checked Then
@@ -447,38 +447,38 @@ Partial Class frmHome
 		intCount = 1
 		
 		Do While intCount <= 4
-			g = Mid(cs, intCount, 1)
-			If g = "F" Then
+			strHex = Mid(cs, intCount, 1)
+			If strHex = "F" Then
 				intIPa(intCount) = 15
-			ElseIf g = "E" Then
+			ElseIf strHex = "E" Then
 				intIPa(intCount) = 14
-			ElseIf g = "D" Then
+			ElseIf strHex = "D" Then
 				intIPa(intCount) = 13
-			ElseIf g = "C" Then
+			ElseIf strHex = "C" Then
 				intIPa(intCount) = 12
-			ElseIf g = "B" Then
+			ElseIf strHex = "B" Then
 				intIPa(intCount) = 11
-			ElseIf g = "A" Then
+			ElseIf strHex = "A" Then
 				intIPa(intCount) = 10
-			ElseIf g = "9" Then
+			ElseIf strHex = "9" Then
 				intIPa(intCount) = 9
-			ElseIf g = "8" Then
+			ElseIf strHex = "8" Then
 				intIPa(intCount) = 8
-			ElseIf g = "7" Then
+			ElseIf strHex = "7" Then
 				intIPa(intCount) = 7
-			ElseIf g = "6" Then
+			ElseIf strHex = "6" Then
 				intIPa(intCount) = 6
-			ElseIf g = "5" Then
+			ElseIf strHex = "5" Then
 				intIPa(intCount) = 5
-			ElseIf g = "4" Then
+			ElseIf strHex = "4" Then
 				intIPa(intCount) = 4
-			ElseIf g = "3" Then
+			ElseIf strHex = "3" Then
 				intIPa(intCount) = 3
-			ElseIf g = "2" Then
+			ElseIf strHex = "2" Then
 				intIPa(intCount) = 2
-			ElseIf g = "1" Then
+			ElseIf strHex = "1" Then
 				intIPa(intCount) = 1
-			ElseIf g = "0" Then
+			ElseIf strHex = "0" Then
 				intIPa(intCount) = 0
 			Else
 			End If

@@ -212,7 +212,7 @@ TIPPERR:    Beep() : txtIPP.Text = "**" : Exit Sub
 
     Private Sub cmdNLD_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLD.Click
         Dim cn As Double
-        Dim strDigit As String
+        Dim strHex As String
         If optGroup.Checked = True Then
             ' In group mode the group bytes come from v() and all three address bytes are sent as
             ' FF. In single mode the group bytes are sent as 80.
@@ -227,8 +227,8 @@ TIPPERR:    Beep() : txtIPP.Text = "**" : Exit Sub
         ' below turns that back into 9*16+11 = 155.
         cn = 255 - cn : cs = Hex(cn).PadLeft(2, "0"c)
         For intCount = 1 To 2
-            strDigit = Mid(cs, intCount, 1)
-            Select Case strDigit
+            strHex = Mid(cs, intCount, 1)
+            Select Case strHex
                 Case Is = "F" : intIPa(intCount) = 15
                 Case Is = "E" : intIPa(intCount) = 14
                 Case Is = "D" : intIPa(intCount) = 13
@@ -265,7 +265,7 @@ TIPPERR:    Beep() : txtIPP.Text = "**" : Exit Sub
 
     Private Sub cmdNLU_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNLU.Click
         Dim cn As Double
-        Dim strDigit As String
+        Dim strHex As String
         If optGroup.Checked = True Then
             intAH = v(1) : intAM = v(2) : intAL = v(3)
             t(1) = &HFF : t(2) = &HFF : t(3) = &HFF
@@ -275,8 +275,8 @@ TIPPERR:    Beep() : txtIPP.Text = "**" : Exit Sub
         cn = Val(txtNLS.Text)
         cn = 255 - cn : cs = Hex(cn).PadLeft(2, "0"c)
         For intCount = 1 To 2
-            strDigit = Mid(cs, intCount, 1)
-            Select Case strDigit
+            strHex = Mid(cs, intCount, 1)
+            Select Case strHex
                 Case Is = "F" : intIPa(intCount) = 15
                 Case Is = "E" : intIPa(intCount) = 14
                 Case Is = "D" : intIPa(intCount) = 13
